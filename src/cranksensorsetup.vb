@@ -1,7 +1,7 @@
 Imports System.IO
 Public Class cranksensorsetup
 
-    Dim path As String = Mid(Application.ExecutablePath, 1, InStrRev(Application.ExecutablePath, "\"))
+    Dim path As String = Mid(Application.ExecutablePath, 1, InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar))
 
     Dim renixmode As Boolean = False
     Public Event burn()
@@ -23,7 +23,7 @@ Public Class cranksensorsetup
             If numcyls(5) = "M" And numcyls(6) = "X" And numcyls(7) = "5" And numcyls(8) = "-" And numcyls(9) = "A" Then
                 CheckBox1.Enabled = False
                 CheckBox1.Checked = False
-                RImage1.Image = System.Drawing.Image.FromFile(path & "\images\mx5-a.gif")
+                RImage1.Image = System.Drawing.Image.FromFile(path & "/images/mx5-a.gif")
                 RImage1.Direction = RImage.DirectionEnum.Clockwise
                 angle.Maximum = 10
                 angle.Minimum = -10
@@ -40,7 +40,7 @@ Public Class cranksensorsetup
                 ' Set before angle.Value changes, so the ValueChanged handler already uses the
                 ' offset mapping.
                 renixmode = True
-                RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel44-2-2.gif")
+                RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel44-2-2.gif")
                 RImage1.Direction = RImage.DirectionEnum.Clockwise
                 CheckBox1.Checked = False
                 CheckBox1.Enabled = False
@@ -57,11 +57,11 @@ Public Class cranksensorsetup
                 Label1.Text = "Static timing correction (+/- 20 degrees):"
             ElseIf numcyls(8) = "1" Then
                 If page5(30) = 0 Then
-                    RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel36cw.gif")
+                    RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel36cw.gif")
                     RImage1.Direction = RImage.DirectionEnum.Clockwise
                     CheckBox1.Checked = False
                 Else
-                    RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel36ccw.gif")
+                    RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel36ccw.gif")
                     RImage1.Direction = RImage.DirectionEnum.Counter_Clockwise
                     CheckBox1.Checked = True
                 End If
@@ -70,11 +70,11 @@ Public Class cranksensorsetup
                 angle.Value = page5(0) * 256 + page5(1)
             Else
                 If page5(30) = 0 Then
-                    RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel60cw.gif")
+                    RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel60cw.gif")
                     RImage1.Direction = RImage.DirectionEnum.Clockwise
                     CheckBox1.Checked = False
                 Else
-                    RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel60ccw.gif")
+                    RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel60ccw.gif")
                     RImage1.Direction = RImage.DirectionEnum.Counter_Clockwise
                     CheckBox1.Checked = True
                 End If
@@ -142,22 +142,22 @@ Public Class cranksensorsetup
     ''' </summary>
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         If numcyls(8) = "i" Then
-            RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheelrenix.gif")
+            RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheelrenix.gif")
             RImage1.Direction = RImage.DirectionEnum.Clockwise
         ElseIf numcyls(8) = "1" Then
             If CheckBox1.Checked = True Then
-                RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel36ccw.gif")
+                RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel36ccw.gif")
                 RImage1.Direction = RImage.DirectionEnum.Counter_Clockwise
             Else
-                RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel36cw.gif")
+                RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel36cw.gif")
                 RImage1.Direction = RImage.DirectionEnum.Clockwise
             End If
         Else
             If CheckBox1.Checked = True Then
-                RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel60ccw.gif")
+                RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel60ccw.gif")
                 RImage1.Direction = RImage.DirectionEnum.Counter_Clockwise
             Else
-                RImage1.Image = System.Drawing.Image.FromFile(path & "\images\wheel60cw.gif")
+                RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel60cw.gif")
                 RImage1.Direction = RImage.DirectionEnum.Clockwise
             End If
         End If

@@ -19,13 +19,13 @@ Public Class running
     ''' The executable's folder. The dial images are loaded from it when the form is built, so a
     ''' missing file stops construction.
     ''' </summary>
-    Dim path As String = Mid(Application.ExecutablePath, 1, InStrRev(Application.ExecutablePath, "\"))
-    Dim revsface As New TextureBrush(New Bitmap(path & "\images\rpmface.jpg"))
-    Dim rpmbezel As New TextureBrush(New Bitmap(path & "\images\largebezel.jpg"))
-    Dim smallbezel As New TextureBrush(New Bitmap(path & "\images\smallbezel.jpg"))
-    Dim voltsface As New TextureBrush(New Bitmap(path & "\images\voltsface.jpg"))
-    Dim dutyface As New TextureBrush(New Bitmap(path & "\images\coolantface.jpg"))
-    Dim pwface As New TextureBrush(New Bitmap(path & "\images\airtempface.jpg"))
+    Dim path As String = Mid(Application.ExecutablePath, 1, InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar))
+    Dim revsface As New TextureBrush(New Bitmap(path & "/images/rpmface.jpg"))
+    Dim rpmbezel As New TextureBrush(New Bitmap(path & "/images/largebezel.jpg"))
+    Dim smallbezel As New TextureBrush(New Bitmap(path & "/images/smallbezel.jpg"))
+    Dim voltsface As New TextureBrush(New Bitmap(path & "/images/voltsface.jpg"))
+    Dim dutyface As New TextureBrush(New Bitmap(path & "/images/coolantface.jpg"))
+    Dim pwface As New TextureBrush(New Bitmap(path & "/images/airtempface.jpg"))
     Dim t As System.Threading.Thread
     Dim t2 As System.Threading.Thread
 

@@ -1,0 +1,103 @@
+Partial Class injbase
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuLoadSites As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuLoggingOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuExcel As System.Windows.Forms.ToolStripMenuItem
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
+        Me.MenuFile = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuExit = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuSetup = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuLoadSites = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuLoggingOptions = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuTools = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuExcel = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuStrip1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'MenuStrip1
+        '
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuSetup, Me.MenuTools})
+        Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Size = New System.Drawing.Size(1016, 24)
+        Me.MenuStrip1.TabIndex = 0
+        '
+        'MenuFile
+        '
+        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuExit})
+        Me.MenuFile.Name = "MenuFile"
+        Me.MenuFile.Text = "&File"
+        '
+        'MenuExit
+        '
+        Me.MenuExit.Name = "MenuExit"
+        Me.MenuExit.Text = "E&xit"
+        '
+        'MenuSetup
+        '
+        Me.MenuSetup.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuLoadSites, Me.MenuLoggingOptions})
+        Me.MenuSetup.Name = "MenuSetup"
+        Me.MenuSetup.Text = "&Setup"
+        '
+        'MenuLoadSites
+        '
+        Me.MenuLoadSites.Name = "MenuLoadSites"
+        Me.MenuLoadSites.Text = "&Load sites setup"
+        '
+        'MenuLoggingOptions
+        '
+        Me.MenuLoggingOptions.Name = "MenuLoggingOptions"
+        Me.MenuLoggingOptions.Text = "L&ogging options"
+        '
+        'MenuTools
+        '
+        Me.MenuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuExcel})
+        Me.MenuTools.Name = "MenuTools"
+        Me.MenuTools.Text = "&Tools"
+        '
+        'MenuExcel
+        '
+        Me.MenuExcel.Name = "MenuExcel"
+        Me.MenuExcel.Text = "&Export to CSV"
+        '
+        'injbase
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(1016, 700)
+        Me.Controls.Add(Me.MenuStrip1)
+        Me.IsMdiContainer = True
+        Me.MainMenuStrip = Me.MenuStrip1
+        Me.Name = "injbase"
+        Me.Text = "Injection Tuner"
+        Me.MenuStrip1.ResumeLayout(False)
+        Me.MenuStrip1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+End Class
