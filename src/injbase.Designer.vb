@@ -4,6 +4,14 @@ Partial Class injbase
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMaps As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFuel1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuFuel2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSpark1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSpark2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuInjTiming As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPwm As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAfr As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSetup As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuLoadSites As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuLoggingOptions As System.Windows.Forms.ToolStripMenuItem
@@ -30,6 +38,14 @@ Partial Class injbase
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
         Me.MenuFile = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuExit = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuMaps = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuFuel1 = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuFuel2 = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuSpark1 = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuSpark2 = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuInjTiming = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuPwm = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuAfr = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuSetup = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuLoadSites = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuLoggingOptions = New System.Windows.Forms.ToolStripMenuItem
@@ -40,7 +56,7 @@ Partial Class injbase
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuSetup, Me.MenuTools})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFile, Me.MenuMaps, Me.MenuSetup, Me.MenuTools})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(1016, 24)
@@ -56,6 +72,51 @@ Partial Class injbase
         '
         Me.MenuExit.Name = "MenuExit"
         Me.MenuExit.Text = "E&xit"
+        '
+        'MenuMaps
+        '
+        Me.MenuMaps.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuFuel1, Me.MenuFuel2, Me.MenuSpark1, Me.MenuSpark2, Me.MenuInjTiming, Me.MenuPwm, Me.MenuAfr})
+        Me.MenuMaps.Name = "MenuMaps"
+        Me.MenuMaps.Text = "&Maps"
+        '
+        'MenuFuel1
+        '
+        Me.MenuFuel1.Name = "MenuFuel1"
+        Me.MenuFuel1.ShortcutKeys = System.Windows.Forms.Keys.F2
+        Me.MenuFuel1.Text = "Primary fuel map"
+        '
+        'MenuFuel2
+        '
+        Me.MenuFuel2.Name = "MenuFuel2"
+        Me.MenuFuel2.ShortcutKeys = System.Windows.Forms.Keys.F4
+        Me.MenuFuel2.Text = "Secondary fuel map"
+        '
+        'MenuSpark1
+        '
+        Me.MenuSpark1.Name = "MenuSpark1"
+        Me.MenuSpark1.ShortcutKeys = System.Windows.Forms.Keys.F3
+        Me.MenuSpark1.Text = "Primary ignition map"
+        '
+        'MenuSpark2
+        '
+        Me.MenuSpark2.Name = "MenuSpark2"
+        Me.MenuSpark2.ShortcutKeys = System.Windows.Forms.Keys.F5
+        Me.MenuSpark2.Text = "Secondary ignition map"
+        '
+        'MenuInjTiming
+        '
+        Me.MenuInjTiming.Name = "MenuInjTiming"
+        Me.MenuInjTiming.Text = "Injection timing map"
+        '
+        'MenuPwm
+        '
+        Me.MenuPwm.Name = "MenuPwm"
+        Me.MenuPwm.Text = "PWM map"
+        '
+        'MenuAfr
+        '
+        Me.MenuAfr.Name = "MenuAfr"
+        Me.MenuAfr.Text = "AFR target map"
         '
         'MenuSetup
         '

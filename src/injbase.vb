@@ -17,6 +17,13 @@ Public Class injbase
     Private WithEvents loadsitesform As loadsites
     Private WithEvents loggingoptionsform As loggingoptions
     Private WithEvents excelform As excel
+    Private WithEvents fuel1form As Form2
+    Private WithEvents fuel2form As fuel2form
+    Private WithEvents spark1form As form4
+    Private WithEvents spark2form As spark2form
+    Private WithEvents injtimingform As form6
+    Private WithEvents pwmform As pwmmap
+    Private WithEvents afrform As afrtargetmap
 
     ''' <summary>
     ''' Shows a child inside this window, or brings it to the front when it is already open.
@@ -53,6 +60,75 @@ Public Class injbase
     End Sub
     Private Sub closedexcel() Handles excelform.ClosedForm
         excelform = Nothing
+    End Sub
+
+    Private Sub MenuFuel1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFuel1.Click
+        If fuel1form Is Nothing Then fuel1form = New Form2
+        showchild(fuel1form)
+    End Sub
+    Private Sub closedfuel1form() Handles fuel1form.ClosedF1
+        fuel1form = Nothing
+    End Sub
+
+    Private Sub MenuFuel2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFuel2.Click
+        If fuel2form Is Nothing Then fuel2form = New fuel2form
+        showchild(fuel2form)
+    End Sub
+    Private Sub closedfuel2form() Handles fuel2form.ClosedForm
+        fuel2form = Nothing
+    End Sub
+
+    Private Sub MenuSpark1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSpark1.Click
+        If spark1form Is Nothing Then spark1form = New form4
+        showchild(spark1form)
+    End Sub
+    Private Sub closedspark1form() Handles spark1form.ClosedForm
+        spark1form = Nothing
+    End Sub
+
+    Private Sub MenuSpark2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuSpark2.Click
+        If spark2form Is Nothing Then spark2form = New spark2form
+        showchild(spark2form)
+    End Sub
+    Private Sub closedspark2form() Handles spark2form.ClosedForm
+        spark2form = Nothing
+    End Sub
+
+    Private Sub MenuInjTiming_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuInjTiming.Click
+        If injtimingform Is Nothing Then injtimingform = New form6
+        showchild(injtimingform)
+    End Sub
+    Private Sub closedinjtimingform() Handles injtimingform.ClosedForm
+        injtimingform = Nothing
+    End Sub
+
+    Private Sub MenuPwm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPwm.Click
+        If pwmform Is Nothing Then pwmform = New pwmmap
+        showchild(pwmform)
+    End Sub
+    Private Sub closedpwmform() Handles pwmform.ClosedForm
+        pwmform = Nothing
+    End Sub
+
+    Private Sub MenuAfr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuAfr.Click
+        If afrform Is Nothing Then afrform = New afrtargetmap
+        showchild(afrform)
+    End Sub
+    Private Sub closedafrform() Handles afrform.ClosedForm
+        afrform = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' New load sites were saved: every open map shows the new load axis.
+    ''' </summary>
+    Private Sub changedloadsites() Handles loadsitesform.changedloadsites
+        If fuel1form IsNot Nothing Then fuel1form.copyaxissitesin()
+        If fuel2form IsNot Nothing Then fuel2form.copyaxissitesin()
+        If spark1form IsNot Nothing Then spark1form.copyaxissitesin()
+        If spark2form IsNot Nothing Then spark2form.copyaxissitesin()
+        If injtimingform IsNot Nothing Then injtimingform.loadtheform()
+        If pwmform IsNot Nothing Then pwmform.copyaxissitesin()
+        If afrform IsNot Nothing Then afrform.copyaxissitesin()
     End Sub
 
 End Class

@@ -130,4 +130,18 @@ Public Module Ui
         Return IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), name)
     End Function
 
+    ''' <summary>
+    ''' Raises one of a control's events as Windows would, through its protected On method.
+    ''' </summary>
+    Public Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
+        Run(Sub() GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e}))
+    End Sub
+
+    ''' <summary>
+    ''' A key pressed in a window, which has it first (KeyPreview) as the program's windows do.
+    ''' </summary>
+    Public Sub Press(ByVal window As Form, ByVal key As Keys)
+        Raise(window, "OnKeyDown", New KeyEventArgs(key))
+    End Sub
+
 End Module
