@@ -14,8 +14,10 @@ Partial Class injbase
     Friend WithEvents MenuAfr As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSetup As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuLoadSites As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStaticTiming As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuLoggingOptions As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRunning As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuExcel As System.Windows.Forms.ToolStripMenuItem
 
     'Form overrides dispose to clean up the component list.
@@ -48,8 +50,10 @@ Partial Class injbase
         Me.MenuAfr = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuSetup = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuLoadSites = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuStaticTiming = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuLoggingOptions = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuTools = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuRunning = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuExcel = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
@@ -120,7 +124,7 @@ Partial Class injbase
         '
         'MenuSetup
         '
-        Me.MenuSetup.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuLoadSites, Me.MenuLoggingOptions})
+        Me.MenuSetup.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuLoadSites, Me.MenuStaticTiming, Me.MenuLoggingOptions})
         Me.MenuSetup.Name = "MenuSetup"
         Me.MenuSetup.Text = "&Setup"
         '
@@ -129,6 +133,11 @@ Partial Class injbase
         Me.MenuLoadSites.Name = "MenuLoadSites"
         Me.MenuLoadSites.Text = "&Load sites setup"
         '
+        'MenuStaticTiming
+        '
+        Me.MenuStaticTiming.Name = "MenuStaticTiming"
+        Me.MenuStaticTiming.Text = "&Static timing"
+        '
         'MenuLoggingOptions
         '
         Me.MenuLoggingOptions.Name = "MenuLoggingOptions"
@@ -136,9 +145,14 @@ Partial Class injbase
         '
         'MenuTools
         '
-        Me.MenuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuExcel})
+        Me.MenuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuRunning, Me.MenuExcel})
         Me.MenuTools.Name = "MenuTools"
         Me.MenuTools.Text = "&Tools"
+        '
+        'MenuRunning
+        '
+        Me.MenuRunning.Name = "MenuRunning"
+        Me.MenuRunning.Text = "&Realtime display"
         '
         'MenuExcel
         '

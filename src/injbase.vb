@@ -17,6 +17,8 @@ Public Class injbase
     Private WithEvents loadsitesform As loadsites
     Private WithEvents loggingoptionsform As loggingoptions
     Private WithEvents excelform As excel
+    Private WithEvents crankform As cranksensorsetup
+    Private WithEvents runningform As running
     Private WithEvents fuel1form As Form2
     Private WithEvents fuel2form As fuel2form
     Private WithEvents spark1form As form4
@@ -52,6 +54,22 @@ Public Class injbase
     End Sub
     Private Sub closedloggingoptions() Handles loggingoptionsform.closedform
         loggingoptionsform = Nothing
+    End Sub
+
+    Private Sub MenuStaticTiming_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuStaticTiming.Click
+        If crankform Is Nothing Then crankform = New cranksensorsetup
+        showchild(crankform)
+    End Sub
+    Private Sub closedcrank() Handles crankform.closedform
+        crankform = Nothing
+    End Sub
+
+    Private Sub MenuRunning_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuRunning.Click
+        If runningform Is Nothing Then runningform = New running
+        showchild(runningform)
+    End Sub
+    Private Sub closedrunning() Handles runningform.closedform
+        runningform = Nothing
     End Sub
 
     Private Sub MenuExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuExcel.Click

@@ -26,6 +26,7 @@ Public Class running
     Dim voltsface As New TextureBrush(New Bitmap(path & "/images/voltsface.jpg"))
     Dim dutyface As New TextureBrush(New Bitmap(path & "/images/coolantface.jpg"))
     Dim pwface As New TextureBrush(New Bitmap(path & "/images/airtempface.jpg"))
+    Dim loadface As New TextureBrush(New Bitmap(path & "/images/loadface.jpg"))
     Dim t As System.Threading.Thread
     Dim t2 As System.Threading.Thread
 

@@ -48,6 +48,11 @@ Public Module Ui
     Public Function Program() As Injection_Tuner.injbase
         Run(Sub()
                 If main Is Nothing OrElse main.IsDisposed Then
+                    ' The windows load their images from beside the program, here the test host.
+                    For Each image In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "images"))
+                        IO.Directory.CreateDirectory(Beside("images"))
+                        IO.File.Copy(image, IO.Path.Combine(Beside("images"), IO.Path.GetFileName(image)), True)
+                    Next
                     main = New Injection_Tuner.injbase
                     main.Show()
                 End If
