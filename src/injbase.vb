@@ -28,6 +28,55 @@ Public Class injbase
     Private WithEvents afrform As afrtargetmap
 
     ''' <summary>
+    ''' The link to the ECU, and the thread that reads its live readings while it is connected.
+    ''' </summary>
+    Private link As New eculink
+    Private poller As Threading.Thread
+
+    ''' <summary>
+    ''' Connects to the ECU the port setting names and reads its signature and every page.
+    ''' </summary>
+    Private Sub injbase_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim port As String = eculink.portsetting()
+        Try
+            link.open(port)
+            link.readall()
+        Catch ex As Exception
+            link.close()
+            MessageBox.Show("No ECU answered on " & port & ". The program goes on without it.", "ECU not found", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
+        If link.connected Then
+            poller = New Threading.Thread(AddressOf poll)
+            poller.IsBackground = True
+            poller.Start()
+        End If
+    End Sub
+
+    Private Sub injbase_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        link.close()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the realtime block about every 60 ms into the live readings, until the link closes.
+    ''' </summary>
+    Private Sub poll()
+        Do
+            Threading.Thread.Sleep(60)
+            Dim readings() As Integer = link.realtime()
+            If readings Is Nothing Then Exit Do
+            rpm = readings(0) * 50
+            map = readings(1)
+            tps = readings(2)
+            volts = readings(3)
+            loadbin = readings(4)
+            rpmbin = readings(5)
+            coolant = readings(12)
+            airtemperature = readings(13)
+            If rpm > maxrevs Then maxrevs = rpm
+        Loop
+    End Sub
+
+    ''' <summary>
     ''' Shows a child inside this window, or brings it to the front when it is already open.
     ''' </summary>
     Private Sub showchild(ByVal child As Form)
@@ -147,6 +196,82 @@ Public Class injbase
         If injtimingform IsNot Nothing Then injtimingform.loadtheform()
         If pwmform IsNot Nothing Then pwmform.copyaxissitesin()
         If afrform IsNot Nothing Then afrform.copyaxissitesin()
+    End Sub
+
+    ' Each map's edits go to its page: Write sends the page, the byte event its key cell, and Burn
+    ' sends the page and burns it.
+    Private Sub writefuel1form() Handles fuel1form.WriteF1
+        link.writepage(0)
+    End Sub
+    Private Sub bytefuel1form() Handles fuel1form.writef1byte
+        link.writebyte(0)
+    End Sub
+    Private Sub burnfuel1form() Handles fuel1form.BurnData
+        link.burnpage(0)
+    End Sub
+
+    Private Sub writefuel2form() Handles fuel2form.Write
+        link.writepage(7)
+    End Sub
+    Private Sub bytefuel2form() Handles fuel2form.writef2byte
+        link.writebyte(7)
+    End Sub
+    Private Sub burnfuel2form() Handles fuel2form.Burn
+        link.burnpage(7)
+    End Sub
+
+    Private Sub writespark1form() Handles spark1form.Write
+        link.writepage(1)
+    End Sub
+    Private Sub bytespark1form() Handles spark1form.writes1byte
+        link.writebyte(1)
+    End Sub
+    Private Sub burnspark1form() Handles spark1form.Burn
+        link.burnpage(1)
+    End Sub
+
+    Private Sub writespark2form() Handles spark2form.Write
+        link.writepage(6)
+    End Sub
+    Private Sub bytespark2form() Handles spark2form.writes2byte
+        link.writebyte(6)
+    End Sub
+    Private Sub burnspark2form() Handles spark2form.Burn
+        link.burnpage(6)
+    End Sub
+
+    Private Sub writeinjtimingform() Handles injtimingform.Write
+        link.writepage(2)
+    End Sub
+    Private Sub byteinjtimingform() Handles injtimingform.writeinjtimbyte
+        link.writebyte(2)
+    End Sub
+    Private Sub burninjtimingform() Handles injtimingform.Burn
+        link.burnpage(2)
+    End Sub
+
+    Private Sub writepwmform() Handles pwmform.Write
+        link.writepage(4)
+    End Sub
+    Private Sub bytepwmform() Handles pwmform.writepwmbyte
+        link.writebyte(4)
+    End Sub
+    Private Sub burnpwmform() Handles pwmform.Burn
+        link.burnpage(4)
+    End Sub
+
+    Private Sub writeafrform() Handles afrform.Write
+        link.writepage(8)
+    End Sub
+    Private Sub byteafrform() Handles afrform.writeafrbyte
+        link.writebyte(8)
+    End Sub
+    Private Sub burnafrform() Handles afrform.Burn
+        link.burnpage(8)
+    End Sub
+
+    Private Sub burnsettings() Handles loadsitesform.SettingsBurned, crankform.burn
+        link.burnpage(5)
     End Sub
 
 End Class

@@ -11,7 +11,7 @@ Public Module Ui
     Private host As Form
     Private main As Injection_Tuner.injbase
 
-    Private Sub start()
+    Private Sub startthread()
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
                                 host = New Form
@@ -30,7 +30,7 @@ Public Module Ui
     ''' Runs action on the window thread and passes on what it throws.
     ''' </summary>
     Public Sub Run(ByVal action As Action)
-        If host Is Nothing Then start()
+        If host Is Nothing Then startthread()
         Dim failure As Exception = Nothing
         host.Invoke(New MethodInvoker(Sub()
                                           Try
@@ -43,31 +43,45 @@ Public Module Ui
     End Sub
 
     ''' <summary>
-    ''' The main window, started once as the program starts it.
+    ''' The main window with no ECU, started once and shared by the tests.
     ''' </summary>
     Public Function Program() As Injection_Tuner.injbase
-        Run(Sub()
-                If main Is Nothing OrElse main.IsDisposed Then
-                    ' The windows load their images from beside the program, here the test host.
-                    For Each image In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "images"))
-                        IO.Directory.CreateDirectory(Beside("images"))
-                        IO.File.Copy(image, IO.Path.Combine(Beside("images"), IO.Path.GetFileName(image)), True)
-                    Next
-                    main = New Injection_Tuner.injbase
-                    main.Show()
-                End If
-            End Sub)
+        If main Is Nothing OrElse main.IsDisposed Then main = Start(Nothing)
         Return main
     End Function
 
     ''' <summary>
-    ''' Opens a window from the main window's menu and returns it.
+    ''' Starts a main window as the program starts, its port setting naming port (none when
+    ''' Nothing), and answers what it says at start, which said gets.
+    ''' </summary>
+    Public Function Start(ByVal port As String, Optional ByVal said As List(Of String) = Nothing) As Injection_Tuner.injbase
+        ' The windows load their images from beside the program, here the test host.
+        IO.Directory.CreateDirectory(Beside("images"))
+        For Each image In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "images"))
+            IO.File.Copy(image, IO.Path.Combine(Beside("images"), IO.Path.GetFileName(image)), True)
+        Next
+        IO.File.Delete(Beside("ecuport.cfg"))
+        If port IsNot Nothing Then IO.File.WriteAllLines(Beside("ecuport.cfg"), {"ECU port:", port})
+        Dim window As Injection_Tuner.injbase = Nothing
+        Dim captions = Answering(Sub()
+                                     window = New Injection_Tuner.injbase
+                                     window.Show()
+                                 End Sub)
+        If said IsNot Nothing Then said.AddRange(captions)
+        IO.File.Delete(Beside("ecuport.cfg"))
+        Return window
+    End Function
+
+    ''' <summary>
+    ''' Opens a window from a main window's menu and returns it.
     ''' </summary>
     Public Function Open(Of T As Form)(ByVal item As ToolStripMenuItem) As T
         Dim found As T = Nothing
         Run(Sub()
+                Dim top As ToolStripItem = item
+                While top.OwnerItem IsNot Nothing : top = top.OwnerItem : End While
                 item.PerformClick()
-                found = main.MdiChildren.OfType(Of T)().Single()
+                found = top.Owner.FindForm().MdiChildren.OfType(Of T)().Single()
             End Sub)
         Return found
     End Function
