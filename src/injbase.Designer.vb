@@ -3,6 +3,8 @@ Partial Class injbase
 
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents MenuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStartLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStopLog As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuExit As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuMaps As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuFuel1 As System.Windows.Forms.ToolStripMenuItem
@@ -39,6 +41,8 @@ Partial Class injbase
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
         Me.MenuFile = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuStartLog = New System.Windows.Forms.ToolStripMenuItem
+        Me.MenuStopLog = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuExit = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuMaps = New System.Windows.Forms.ToolStripMenuItem
         Me.MenuFuel1 = New System.Windows.Forms.ToolStripMenuItem
@@ -68,9 +72,19 @@ Partial Class injbase
         '
         'MenuFile
         '
-        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuExit})
+        Me.MenuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuStartLog, Me.MenuStopLog, Me.MenuExit})
         Me.MenuFile.Name = "MenuFile"
         Me.MenuFile.Text = "&File"
+        '
+        'MenuStartLog
+        '
+        Me.MenuStartLog.Name = "MenuStartLog"
+        Me.MenuStartLog.Text = "Start &log"
+        '
+        'MenuStopLog
+        '
+        Me.MenuStopLog.Name = "MenuStopLog"
+        Me.MenuStopLog.Text = "Sto&p log"
         '
         'MenuExit
         '

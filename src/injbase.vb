@@ -37,6 +37,7 @@ Public Class injbase
     ''' Connects to the ECU the port setting names and reads its signature and every page.
     ''' </summary>
     Private Sub injbase_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        readlogsettings()
         Dim port As String = eculink.portsetting()
         Try
             link.open(port)
@@ -53,6 +54,7 @@ Public Class injbase
     End Sub
 
     Private Sub injbase_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        MenuStopLog_Click(Nothing, Nothing)
         link.close()
     End Sub
 
@@ -73,7 +75,82 @@ Public Class injbase
             coolant = readings(12)
             airtemperature = readings(13)
             If rpm > maxrevs Then maxrevs = rpm
+            writelog(readings)
         Loop
+    End Sub
+
+    ''' <summary>
+    ''' Reads logsettings.cfg from beside the program, in the layout the logging options window
+    ''' writes: a header line, lograte, then a 0 or 1 line for each of the 24 readings. Without the
+    ''' file every reading is logged at the maximum rate.
+    ''' </summary>
+    Private Sub readlogsettings()
+        Dim file As String = Mid(Application.ExecutablePath, 1, InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar)) + "logsettings.cfg"
+        If IO.File.Exists(file) Then
+            Dim lines() As String = IO.File.ReadAllLines(file)
+            lograte = CInt(lines(1))
+            For i As Integer = 0 To 23
+                logsettings(i) = CInt(lines(2 + i))
+            Next
+        Else
+            lograte = 0
+            For i As Integer = 0 To 23
+                logsettings(i) = 1
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The datalog while one runs: its file, its clock and the realtime blocks seen since it
+    ''' started. It is shared with the polling thread.
+    ''' </summary>
+    Private logfile As IO.StreamWriter
+    Private logclock As Stopwatch
+    Private logblocks As Integer
+
+    ''' <summary>
+    ''' Starts a new log in the logs folder that Export to CSV opens: the header line and the 24
+    ''' flags it checks. The file stays locked until the log stops.
+    ''' </summary>
+    Private Sub MenuStartLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuStartLog.Click
+        MenuStopLog_Click(Nothing, Nothing)
+        IO.Directory.CreateDirectory("logs")
+        Dim name As String = "logs/log" & Date.Now.ToString("ddMMyyHHmmssfff") & ".log"
+        Dim file As New IO.StreamWriter(New IO.FileStream(name, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None))
+        file.WriteLine("Dralatec Log File - Injection")
+        For i As Integer = 0 To 23
+            file.WriteLine(logsettings(i))
+        Next
+        SyncLock Me
+            logblocks = 0
+            logclock = Stopwatch.StartNew()
+            logfile = file
+        End SyncLock
+    End Sub
+
+    Private Sub MenuStopLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuStopLog.Click
+        SyncLock Me
+            If logfile IsNot Nothing Then logfile.Close()
+            logfile = Nothing
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Logs a realtime block when lograte keeps it (0: every one, 1: every 2nd, 2: every 4th, 3:
+    ''' every 8th): the milliseconds since the log started, then each chosen reading, raw, in
+    ''' channel order.
+    ''' </summary>
+    Private Sub writelog(ByVal readings() As Integer)
+        SyncLock Me
+            If logfile Is Nothing Then Return
+            logblocks += 1
+            If (logblocks - 1) Mod (1 << lograte) <> 0 Then Return
+            Dim line As String = CStr(logclock.ElapsedMilliseconds)
+            For i As Integer = 0 To 23
+                If logsettings(i) = 1 Then line &= " " & readings(i)
+            Next
+            logfile.WriteLine(line)
+        End SyncLock
     End Sub
 
     ''' <summary>
