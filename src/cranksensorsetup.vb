@@ -88,7 +88,7 @@ Public Class cranksensorsetup
             Else
                 RImage1.Rotation = angle.Value
             End If
-            If page5(72) = -1 Then
+            If page5(72) = 1 Then
                 CheckBox2.Checked = True
             Else
                 CheckBox2.Checked = False

@@ -27,8 +27,7 @@ Partial Public Class excel
     Dim ctr As Integer
     Dim FileName As String
     ''' <summary>
-    ''' These lists are never cleared, so opening a second log appends its samples after those of
-    ''' the first.
+    ''' One entry per sample for each column; each Browse starts them empty.
     ''' </summary>
     Dim arX As New ArrayList, arR As New ArrayList, arM As New ArrayList, arT As New ArrayList, arV As New ArrayList, arL As New ArrayList, arS As New ArrayList
     Dim arA As New ArrayList, arP1 As New ArrayList, arP2 As New ArrayList, arD1 As New ArrayList, arD2 As New ArrayList, arI As New ArrayList
@@ -52,6 +51,9 @@ Partial Public Class excel
 
                 If .ShowDialog = DialogResult.OK Then
                     openlogfilename = .FileName
+                    For Each samples As ArrayList In {arX, arR, arM, arT, arV, arL, arS, arA, arP1, arP2, arD1, arD2, arI, arCt, arAt, arCFB, arAFB, arDw, arIO, arAF1, arAF2, arAFT, arAFFB, arID, arBD}
+                        samples.Clear()
+                    Next
                     login = New StreamReader(.OpenFile)
                     loginopen = True
                     Dim logstring As String = login.ReadLine()

@@ -345,7 +345,7 @@ Public Class pwmmap
                         Buttons(x).Text = 100
                     End If
                 ElseIf func = 2 Then
-                    If CDbl(Buttons(x).Text) - Convert.ToDouble(val) > -1 Then
+                    If CDbl(Buttons(x).Text) - Convert.ToDouble(val) >= 0 Then
                         Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) - Convert.ToDouble(val), 1, -2, -2, -2)
                     Else
                         Buttons(x).Text = 0
