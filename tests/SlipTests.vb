@@ -14,7 +14,9 @@ Public Class SlipTests
                 window.Button1.PerformClick()
                 window.Close()
             End Sub)
-        Assert.True(Open(Of cranksensorsetup)(Program().MenuStaticTiming).CheckBox2.Checked)
+        window = Open(Of cranksensorsetup)(Program().MenuStaticTiming)
+        Assert.True(window.CheckBox2.Checked)
+        Run(Sub() window.Close())
     End Sub
 
     <Fact>
