@@ -55,6 +55,16 @@ Public Class MapTests
         Press(window, Keys.Enter)
     End Sub
 
+    ''' <summary>
+    ''' Drags from the first cell across the second; the map then opens its adjust dialog. Run it
+    ''' in one call to the window thread, so that no pointer event of the display falls between.
+    ''' </summary>
+    Friend Shared Sub Drag(ByVal grid() As sites)
+        Raise(grid(0), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Raise(grid(0), "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 5, 0))
+        Raise(grid(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 5, 0))
+    End Sub
+
     <Theory>
     <InlineData("primary fuel")>
     <InlineData("secondary fuel")>
@@ -107,12 +117,7 @@ Public Class MapTests
     Public Sub DragSelectionIsAdjustedThroughItsDialog(ByVal name As String)
         Dim window = OpenMap(name)
         Dim grid = Cells(window)
-        ' One gesture in one go, so that no pointer event of the display falls between its steps.
-        Run(Sub()
-                Raise(grid(0), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                Raise(grid(0), "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 5, 0))
-                Raise(grid(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 5, 0))
-            End Sub)
+        Run(Sub() Drag(grid))
         Dim dialog = Program().MdiChildren.OfType(Of mapadjust).Single()
         Run(Sub()
                 dialog.NumericUpDown1.Value = CDec(Maps(name).Typed)

@@ -25,9 +25,7 @@ Public Class SlipTests
         MapTests.Enter(window, 0, "0.5")
         Dim grid = MapTests.Cells(window)
         Run(Sub()
-                Raise(grid(0), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                Raise(grid(0), "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 50, 5, 0))
-                Raise(grid(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 5, 0))
+                MapTests.Drag(grid)
                 Dim dialog = Program().MdiChildren.OfType(Of mapadjust).Single()
                 dialog.RadioButton3.Checked = True
                 dialog.NumericUpDown1.Value = 1
