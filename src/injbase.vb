@@ -28,10 +28,9 @@ Public Class injbase
     Private WithEvents afrform As afrtargetmap
 
     ''' <summary>
-    ''' The link to the ECU, and the thread that reads its live readings while it is connected.
+    ''' The link to the ECU.
     ''' </summary>
     Private link As New eculink
-    Private poller As Threading.Thread
 
     ''' <summary>
     ''' Connects to the ECU the port setting names and reads its signature and every page.
@@ -47,7 +46,8 @@ Public Class injbase
             MessageBox.Show("No ECU answered on " & port & ". The program goes on without it.", "ECU not found", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
         If link.connected Then
-            poller = New Threading.Thread(AddressOf poll)
+            ' This thread reads the live readings while the link stays connected.
+            Dim poller As New Threading.Thread(AddressOf poll)
             poller.IsBackground = True
             poller.Start()
         End If
