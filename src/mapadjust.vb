@@ -12,6 +12,8 @@ Public Class mapadjust
     ''' func 0 sets, 1 adds and 2 subtracts val; the map does the arithmetic and clamping.
     ''' </summary>
     Public Event changeval(ByVal func As Integer, ByVal val As Decimal)
+    ' The map's range, which Set picks from; Add and Subtract pick an amount up to its width.
+    Private setminimum, setmaximum As Decimal
 
     ''' <summary>
     ''' Sets the range and step of the value the user may pick, those of the map's cells.
@@ -26,6 +28,15 @@ Public Class mapadjust
         NumericUpDown1.Increment = stepsize
         NumericUpDown1.Minimum = minimum
         NumericUpDown1.Maximum = maximum
+        setminimum = minimum : setmaximum = maximum
+    End Sub
+
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If RadioButton1.Checked Then
+            NumericUpDown1.Maximum = setmaximum : NumericUpDown1.Minimum = setminimum
+        Else
+            NumericUpDown1.Minimum = 0 : NumericUpDown1.Maximum = setmaximum - setminimum
+        End If
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

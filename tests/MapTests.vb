@@ -65,6 +65,17 @@ Public Class MapTests
         Raise(grid(0), "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 50, 5, 0))
     End Sub
 
+    ''' <summary>
+    ''' Chooses Set, Add or Subtract in the adjust dialog, gives the value and presses Apply.
+    ''' </summary>
+    Friend Shared Sub Apply(ByVal dialog As mapadjust, ByVal choice As RadioButton, ByVal value As Decimal)
+        Run(Sub()
+                choice.Checked = True
+                dialog.NumericUpDown1.Value = value
+                dialog.Button1.PerformClick()
+            End Sub)
+    End Sub
+
     <Theory>
     <InlineData("primary fuel")>
     <InlineData("secondary fuel")>
@@ -119,12 +130,17 @@ Public Class MapTests
         Dim grid = Cells(window)
         Run(Sub() Drag(grid))
         Dim dialog = Program().MdiChildren.OfType(Of mapadjust).Single()
-        Run(Sub()
-                dialog.NumericUpDown1.Value = CDec(Maps(name).Typed)
-                dialog.Button1.PerformClick()
-            End Sub)
+        Apply(dialog, dialog.RadioButton1, CDec(Maps(name).Typed))
         Assert.Equal({Maps(name).Stored, Maps(name).Stored, 0}, Maps(name).Page().Take(3).ToArray())
         Assert.Equal(Maps(name).Typed, grid(1).Text)
+        If name = "afr target" Then
+            ' Add and Subtract take an amount, not a ratio: 14.7 + 0.5, then - 0.3.
+            Apply(dialog, dialog.RadioButton2, 0.5D)
+            Assert.Equal("15.2", grid(1).Text)
+            Assert.Equal(CInt((15.2 - 10) / 0.0392), page8(1))
+            Apply(dialog, dialog.RadioButton3, 0.3D)
+            Assert.Equal("14.9", grid(1).Text)
+        End If
         Run(Sub() dialog.Close())
         Assert.NotEqual(Color.Yellow, grid(1).BackColor)
     End Sub
