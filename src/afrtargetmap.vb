@@ -331,6 +331,7 @@ Public Class afrtargetmap
     End Sub
 
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Decimal) Handles mapadjustform.changeval
+        Try
         For i As Integer = 0 To 251
             ' The selection is read back from colour, so only cells still yellow are changed. func
             ' 0 sets the value, 1 adds capped at 19.9, and 2 subtracts floored at 10.0.
@@ -358,6 +359,10 @@ Public Class afrtargetmap
         senddataout()
         RaiseEvent Write()
         If showingafr3d = True Then afr3dform.update3d()
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            MessageBox.Show("AFR value must be 10.0 - 19.9", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
     Sub tracer()
@@ -493,9 +498,9 @@ Public Class afrtargetmap
         prevkeysitey = keysitey : prevkeysitex = keysitex
         If Not Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue : Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
 
-        ' Focus moves to the cursor cell only while the form itself reports focus, so this
-        ' timer-driven repaint does not pull focus from other windows.
-        If entered And Me.Focused Then
+        ' Focus moves to the cursor cell only while the form or one of its cells has focus, so
+        ' this timer-driven repaint does not pull focus from other windows.
+        If entered And Me.ContainsFocus Then
             Buttons(keysitey * 18 + keysitex).Focus()
             Buttons(keysitey * 18 + keysitex).SelectAll()
             entered = False
@@ -543,14 +548,25 @@ Public Class afrtargetmap
     End Sub
 
     ''' <summary>
-    ''' This runs on a worker thread, so handlers of writeafrbyte and update3d run off the UI
-    ''' thread.
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
     ''' </summary>
     Sub gosend()
-        senddataout()
-        RaiseEvent writeafrbyte()
-        If showingafr3d = True Then afr3dform.update3d()
-        writtencheck = True
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
+                RaiseEvent writeafrbyte()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingafr3d = True Then afr3dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
 
     Public Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -561,15 +577,15 @@ Public Class afrtargetmap
                 changedsite(keysitey * 18 + keysitex) = True
                 Dim x As Integer
                 For x = 0 To 251
-                    ' Any cell text that CDbl cannot read, blank included, throws here and shows
-                    ' the range message.
+                    If Buttons(x).Text = "" Then Buttons(x).Text = FormatNumber(10 + page8(x) * 0.0392, 1)
+                    ' Any other cell text that CDbl cannot read throws here and shows the range
+                    ' message.
                     If CDbl(Buttons(x).Text) > max Then
                         max = CInt(Buttons(x).Text)
                     ElseIf CDbl(Buttons(x).Text) < min Then
                         min = CInt(Buttons(x).Text)
                     End If
 
-                    If Buttons(x).Text = "" Then Buttons(x).Text = FormatNumber(10 + page8(x) * 0.0392, 1)
                     ' The scan stops at the first out-of-range cell and restores that cell from
                     ' page8. senddataout is then skipped, so page8 keeps its previous values.
                     If CDbl(Buttons(x).Text) > 19.9 Or CDbl(Buttons(x).Text) < 10 Then
@@ -595,12 +611,14 @@ Public Class afrtargetmap
                         max = CInt(Buttons(keysitey * 18 + keysitex).Text)
                     End If
                     ' writtencheck allows one send at a time. Steps made while gosend is running
-                    ' change only the text and go out with the first step after it finishes.
+                    ' change the text and set resend, and gosend sends again.
                     If writtencheck Then
                         writtencheck = False
                         gui = New Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -619,6 +637,8 @@ Public Class afrtargetmap
                         gui = New Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -836,10 +856,10 @@ Public Class afrtargetmap
             Dim c As Integer
             c = max - min
             For x = 0 To 251
-                ' Resetting every cell also clears any yellow drag selection.
-                Buttons(x).BackColor = Color.FromArgb(200, 200, 255) : Buttons(x).ForeColor = Color.Black
+                ' Every cell is reset but the yellow drag selection, while the adjust form is open.
+                If Not (showingmapadjustform And Buttons(x).BackColor.Equals(Color.Yellow)) Then Buttons(x).BackColor = Color.FromArgb(200, 200, 255) : Buttons(x).ForeColor = Color.Black
             Next
-            Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue : Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
+            If Not (showingmapadjustform And Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow)) Then Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue : Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
         Catch
         End Try
     End Sub
@@ -880,6 +900,7 @@ Public Class afrtargetmap
     Dim powerenable As Boolean = False
     Dim loadedpage As Boolean = False
     Dim writtencheck As Boolean = True
+    Dim resend As Boolean = False
 
     Dim prevkeysitex As Integer
     Dim prevkeysitey As Integer

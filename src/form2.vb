@@ -24,6 +24,7 @@ Public Class Form2
     Dim view As Integer = 0
     Dim loadedpage As Boolean = False
     Dim writtencheck As Boolean = True
+    Dim resend As Boolean = False
     Dim prevkeysitex As Integer, prevkeysitey As Integer
     Dim entered As Boolean = False
     Dim minloadsite As Integer = 0
@@ -330,6 +331,7 @@ Public Class Form2
         dragged = False
     End Sub
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Integer) Handles mapadjustform.changeval
+        Try
         For loop1 = 0 To 251
             ' The drag selection is held only as cell colour. Color.Equals also compares
             ' known-colour identity, so only Color.Yellow itself matches, not an equal
@@ -359,6 +361,10 @@ Public Class Form2
         senddataout()
         RaiseEvent WriteF1()
         If showingfuel13d Then fuel13dform.update3d()
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            System.Windows.Forms.MessageBox.Show("Incremental fuel value must be 0 - 255", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
     Sub tracer()
         Try
@@ -479,8 +485,9 @@ Public Class Form2
             Buttons(Module1.keysitey * 18 + Module1.keysitex).BackColor = Color.Blue
             Buttons(Module1.keysitey * 18 + Module1.keysitex).ForeColor = Color.White
         End If
-        ' Focus moves only while the form itself has focus. entered makes each move a one-shot.
-        If entered = True And Me.Focused Then
+        ' Focus moves only while the form or one of its cells has focus. entered makes each move a
+        ' one-shot.
+        If entered = True And Me.ContainsFocus Then
             Buttons(Module1.keysitey * 18 + Module1.keysitex).Focus()
             Buttons(Module1.keysitey * 18 + Module1.keysitex).SelectAll()
             entered = False
@@ -521,11 +528,26 @@ Public Class Form2
             e.Handled = True
         End If
     End Sub
+    ''' <summary>
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
+    ''' </summary>
     Private Sub gosend()
-        senddataout()
-        RaiseEvent writef1byte()
-        If showingfuel13d Then fuel13dform.update3d()
-        writtencheck = True
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
+                RaiseEvent writef1byte()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingfuel13d Then fuel13dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
     Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Keyboard editing works only in the Incremental view; the other views are read-only.
@@ -538,13 +560,13 @@ Public Class Form2
                     ' CDbl throw. Both cases end in the same message without sending anything.
                     changedsite(Module1.keysitey * 18 + Module1.keysitex) = True
                     For loop1 = 0 To 251
+                        If StrComp(Buttons(loop1).Text, "") = 0 Then
+                            Buttons(loop1).Text = Module1.page0(loop1)
+                        End If
                         If CDbl(Buttons(loop1).Text) > max Then
                             max = CInt(Buttons(loop1).Text)
                         ElseIf CDbl(Buttons(loop1).Text) < min Then
                             min = CInt(Buttons(loop1).Text)
-                        End If
-                        If StrComp(Buttons(loop1).Text, "") = 0 Then
-                            Buttons(loop1).Text = Module1.page0(Module1.keysitey * 18 + Module1.keysitex)
                         End If
                         If CDbl(Buttons(loop1).Text) > 255 Or CDbl(Buttons(loop1).Text) < 0 Then
                             Buttons(loop1).Text = Module1.page0(loop1)
@@ -571,12 +593,14 @@ Public Class Form2
                         changedsite(Module1.keysitey * 18 + Module1.keysitex) = True
                         If CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) > max Then max = CInt(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text)
                         ' writtencheck stays False until gosend finishes, so key presses during a
-                        ' send start no further thread; their changes go out with the next send.
+                        ' send start no further thread; they set resend, and gosend sends again.
                         If writtencheck = True Then
                             writtencheck = False
                             gui = New Threading.Thread(AddressOf Me.gosend)
                             gui.IsBackground = True
                             gui.Start()
+                        Else
+                            resend = True
                         End If
                     End If
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).SelectAll()
@@ -593,6 +617,8 @@ Public Class Form2
                             gui = New Threading.Thread(AddressOf Me.gosend)
                             gui.IsBackground = True
                             gui.Start()
+                        Else
+                            resend = True
                         End If
                     End If
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).SelectAll()
@@ -704,10 +730,12 @@ Public Class Form2
             senddataout()
 
             ' page0 is checked again after the copy, since in the time and duty-cycle views the
-            ' converted values can leave 0..255 while the displayed ones pass.
+            ' converted values can leave 0..255 while the displayed ones pass. Such a value is
+            ' held to 0..255, and the cells show page0 again in the view's units.
             For loop1 = 0 To 251
                 If Module1.page0(loop1) > 255 Or Module1.page0(loop1) < 0 Then
-                    Buttons(loop1).Text = Module1.page0(loop1)
+                    Module1.page0(loop1) = Math.Max(0, Math.Min(255, Module1.page0(loop1)))
+                    copydatain()
                     Throw (New ArgumentException("Exception"))
                 End If
             Next loop1
@@ -764,7 +792,11 @@ Public Class Form2
         Else
             For loop1 = 0 To 251
                 Dim axiscode As Integer = Module1.page5((loop1 Mod 18) + 141)
-                Module1.page0(loop1) = CInt(CDbl(Buttons(loop1).Text) / (0.0833 * axiscode) / (Module1.injres / 1000))
+                ' The duty shown is rounded to whole percent, so only a cell that no longer shows
+                ' what copydatain made of page0 is converted back.
+                If Buttons(loop1).Text <> CStr(CInt(Module1.page0(loop1) * (Module1.injres / 1000) * 0.0833 * axiscode)) Then
+                    Module1.page0(loop1) = CInt(CDbl(Buttons(loop1).Text) / (0.0833 * axiscode) / (Module1.injres / 1000))
+                End If
             Next
         End If
     End Sub
@@ -841,8 +873,9 @@ Public Class Form2
         If showingfuel13d = True Then fuel13dform.drawgraph()
     End Sub
     ''' <summary>
-    ''' Resets every cell to pale green, which also clears a drag selection and the power-run trail,
-    ''' then marks the keyed cell blue in the Incremental view.
+    ''' Resets every cell to pale green, which clears the power-run trail, but keeps a drag
+    ''' selection's yellow while the adjust window is open; then marks the keyed cell blue in the
+    ''' Incremental view.
     ''' </summary>
     Sub CheckColours()
         Try
@@ -850,10 +883,11 @@ Public Class Form2
             Dim loop1 As Integer
 
             For loop1 = 0 To 251
+                If showingmapadjustform And Buttons(loop1).BackColor.Equals(Color.Yellow) Then Continue For
                 Buttons(loop1).BackColor = Color.FromArgb(152, 251, 152)
                 Buttons(loop1).ForeColor = Color.Black
             Next loop1
-            If view = 0 Then
+            If view = 0 And (showingmapadjustform And Buttons(Module1.keysitey * 18 + Module1.keysitex).BackColor.Equals(Color.Yellow)) = False Then
                 Buttons(Module1.keysitey * 18 + Module1.keysitex).BackColor = Color.Blue
                 Buttons(Module1.keysitey * 18 + Module1.keysitex).ForeColor = Color.White
             End If

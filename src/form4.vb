@@ -18,6 +18,7 @@ Public Class form4
     Dim powerenable As Boolean = False
     Dim loadedpage As Boolean = False
     Dim writtencheck As Boolean = True
+    Dim resend As Boolean = False
     Dim prevkeysitex As Integer
     Dim prevkeysitey As Integer
     Dim entered As Boolean = False
@@ -391,6 +392,7 @@ Public Class form4
 
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Integer) Handles mapadjustform.changeval
         Dim iteration As Integer
+        Try
         For iteration = 0 To 251
             ' A Yellow BackColor is the only record of the drag selection. Any code that repaints
             ' a Yellow cell removes it from the set this loop edits.
@@ -418,6 +420,10 @@ Public Class form4
         senddataout()
         RaiseEvent Write()
         If showingspark13d Then spark13dform.update3d()
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            MessageBox.Show("Ignition advance must be 0 - 49 degrees", "Check value...", System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
 #End Region
@@ -558,8 +564,9 @@ Public Class form4
             Buttons((keysitey * 18) + keysitex).ForeColor = (System.Drawing.Color.White)
         End If
 
-        ' Focus moves only while the form has focus, so ticks don't pull focus from other windows.
-        If entered And Me.Focused Then
+        ' Focus moves only while the form or one of its cells has focus, so ticks don't pull focus
+        ' from other windows.
+        If entered And Me.ContainsFocus Then
             Buttons((keysitey * 18) + keysitex).Focus()
             Buttons((keysitey * 18) + keysitex).SelectAll()
             entered = False
@@ -617,11 +624,26 @@ Public Class form4
         End If
 
     End Sub
+    ''' <summary>
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
+    ''' </summary>
     Private Sub gosend()
-        senddataout()
-        RaiseEvent writes1byte()
-        If showingspark13d Then spark13dform.update3d()
-        writtencheck = True
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
+                RaiseEvent writes1byte()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingspark13d Then spark13dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
 
     Public Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -634,13 +656,13 @@ Public Class form4
                 changedsite(keysitex + (18 * keysitey)) = True
                 Dim iteration As Integer
                 For iteration = 0 To (18 * 14) - 1
+                    If (Buttons(iteration).Text = "") Then
+                        Buttons(iteration).Text = CStr(page1(iteration))
+                    End If
                     If CDbl(Buttons(iteration).Text) > max Then
                         max = CInt(Buttons(iteration).Text)
                     ElseIf CDbl(Buttons(iteration).Text) < min Then
                         min = CInt(Buttons(iteration).Text)
-                    End If
-                    If (Buttons(iteration).Text = "") Then
-                        Buttons(iteration).Text = CStr(page1((keysitey * 18) + keysitex))
                     End If
                     ' The first out-of-range cell is restored from page1, and the throw skips
                     ' senddataout and Write. page1 and the unit keep their old values, and cells
@@ -674,14 +696,15 @@ Public Class form4
                     End If
 
                     ' writtencheck is False while a gosend thread runs, so a key repeat does not
-                    ' start a second thread. gosend sends every cell, so the next send carries
-                    ' every pending edit.
+                    ' start a second thread. It sets resend instead, and gosend sends again.
                     If writtencheck Then
                         writtencheck = False
                         gui = New Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
                         'this will allow the sending threas and enttering code to run in paralell
+                    Else
+                        resend = True
                     End If
 
                 End If
@@ -705,6 +728,8 @@ Public Class form4
                         gui = New Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
 
                 End If
@@ -955,7 +980,8 @@ Public Class form4
     End Sub
 
     ''' <summary>
-    ''' This resets every cell, so it also clears the selection and the power-run trail.
+    ''' This resets every cell, so it clears the power-run trail; the yellow selection stays while
+    ''' the adjust form is open.
     ''' </summary>
     Public Sub CheckColours()
         Try
@@ -963,11 +989,13 @@ Public Class form4
             Dim temp2 As Integer = max - min
 
             For iteration = 0 To (18 * 14) - 1
+                If showingmapadjustform And Buttons(iteration).BackColor.Equals(System.Drawing.Color.Yellow) Then Continue For
                 Buttons(iteration).BackColor = (System.Drawing.Color.FromArgb(255, 150, 150))
                 Buttons(iteration).ForeColor = (System.Drawing.Color.Black)
             Next iteration
 
 
+            If showingmapadjustform And Buttons((keysitey * 18) + keysitex).BackColor.Equals(System.Drawing.Color.Yellow) Then Exit Try
             Buttons((keysitey * 18) + keysitex).BackColor = (System.Drawing.Color.Blue)
             Buttons((keysitey * 18) + keysitex).ForeColor = (System.Drawing.Color.White)
 

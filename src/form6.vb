@@ -24,6 +24,7 @@ Public Class form6
     Dim powerenable As Boolean = False
     Dim loadedpage As Boolean = False
     Dim writtencheck As Boolean = True
+    Dim resend As Boolean = False
     Dim prevkeysitex As Integer
     Dim prevkeysitey As Integer
     Dim entered As Boolean = False
@@ -368,6 +369,7 @@ Public Class form6
 
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Integer) Handles mapadjustform.changeval
         Dim t As Integer
+        Try
         For t = 0 To 251
             ' A yellow background is the only record of the drag selection. The colour resets
             ' elsewhere skip yellow cells, so the selection survives the live-cursor updates.
@@ -377,7 +379,7 @@ Public Class form6
                 ElseIf func = 1 Then
                     ' Adding is capped at 358 and subtracting is floored at 0, the same limits the
                     ' Enter and save checks enforce.
-                    If CDbl(Buttons(t).Text) + val < 360 Then
+                    If CDbl(Buttons(t).Text) + val < 359 Then
                         Buttons(t).Text = CDbl(Buttons(t).Text) + val
                     Else
                         Buttons(t).Text = 358
@@ -397,6 +399,10 @@ Public Class form6
         If showingspark13d = True Then
             injtiming3dform.update3d()
         End If
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            MessageBox.Show("Injection angle must be 0 - 358 degrees", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
     Sub tracer()
@@ -526,8 +532,8 @@ Public Class form6
         End If
 
         ' entered is cleared only when focus is actually moved, so a pending move waits until
-        ' Me.Focused is true.
-        If entered = True And Me.Focused = True Then
+        ' the form or one of its cells has focus.
+        If entered = True And Me.ContainsFocus = True Then
 
             Buttons(keysitey * 18 + keysitex).Focus()
             Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -576,18 +582,30 @@ Public Class form6
         End If
     End Sub
 
+    ''' <summary>
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
+    ''' </summary>
     Private Sub gosend()
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
 
-        senddataout()
-
-        ' PageUp/PageDown raise writeinjtimbyte, Enter and the adjust form raise Write, and save
-        ' raises Burn.
-        RaiseEvent writeinjtimbyte()
-        If showingspark13d = True Then
-            injtiming3dform.update3d()
-        End If
-        ' The gate reopens only after the event handlers and the 3D update have returned.
-        writtencheck = True
+                ' PageUp/PageDown raise writeinjtimbyte, Enter and the adjust form raise Write, and
+                ' save raises Burn.
+                RaiseEvent writeinjtimbyte()
+                ' The gate reopens only after the event handlers and the 3D update have returned.
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingspark13d = True Then injtiming3dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
 
     Public Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -599,13 +617,13 @@ Public Class form6
                 Dim i As Integer
                 ' max and min restart at 0 and 255 so the first cell sets both.
                 For i = 0 To 251
+                    If Buttons(i).Text = "" Then
+                        Buttons(i).Text = page2(i) * 2
+                    End If
                     If CDbl(Buttons(i).Text) > max Then
                         max = Buttons(i).Text
                     ElseIf CDbl(Buttons(i).Text) < min Then
                         min = Buttons(i).Text
-                    End If
-                    If Buttons(i).Text = "" Then
-                        Buttons(i).Text = page2(keysitey * 18 + keysitex) * 2
                     End If
                     ' An out-of-range cell is reset to its stored angle, and the throw jumps to
                     ' the message. Nothing is sent unless every cell is 0 to 358.
@@ -635,13 +653,15 @@ Public Class form6
                         max = Buttons(keysitey * 18 + keysitex).Text
                     End If
                     ' writtencheck lets at most one gosend thread run at a time. Presses while it
-                    ' runs still change the cell but start no new send; the next press after it
-                    ' finishes sends the whole map.
+                    ' runs still change the cell but start no new send; they set resend, and
+                    ' gosend sends again.
                     If writtencheck = True Then
                         writtencheck = False
                         gui = New System.Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -660,6 +680,8 @@ Public Class form6
                         gui = New System.Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -918,10 +940,13 @@ Public Class form6
             Dim diff As Integer = max - min
             Dim i As Integer
             For i = 0 To 251
+                If showingmapadjustform And Buttons(i).BackColor.Equals(Color.Yellow) Then Continue For
                 Buttons(i).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
                 Buttons(i).ForeColor = Color.Black
             Next
-            ' Resetting every cell also clears any yellow selection and the power-run trail.
+            ' Resetting every cell clears the power-run trail; the yellow selection stays while the
+            ' adjust form is open.
+            If showingmapadjustform And Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Exit Try
             Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue
             Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
 

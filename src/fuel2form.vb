@@ -10,6 +10,7 @@ Public Class fuel2form
     Dim view As Integer = 0
     Dim loadedpage As Boolean = False
     Dim writtencheck As Boolean = True
+    Dim resend As Boolean = False
     Dim prevkeysitex As Integer
     Dim prevkeysitey As Integer
     Dim entered As Boolean = False
@@ -332,6 +333,7 @@ Public Class fuel2form
     ''' </summary>
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Integer) Handles mapadjustform.changeval
         Dim x As Integer
+        Try
         For x = 0 To 251
             ' Yellow is the only record of the selection. Any code that repaints cells must skip
             ' yellow ones, or the adjustment would miss them.
@@ -357,6 +359,10 @@ Public Class fuel2form
         senddataout()
         RaiseEvent Write()
         If showingfuel23d Then fuel23dform.update3d()
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            MessageBox.Show("Incremental fuel value must be 0 - 255", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
     Sub tracer()
         Try
@@ -466,7 +472,7 @@ Public Class fuel2form
             keysitex = rpmbin
         End If
         ' entered is set only when the key cell changes, so focus moves once per change rather
-        ' than on every 35 ms tick.
+        ' than on every 35 ms tick, while the form or one of its cells has focus.
         If ((prevkeysitey = keysitey) = False) Or ((prevkeysitex = keysitex) = False) Then entered = True
         prevkeysitey = keysitey
         prevkeysitex = keysitex
@@ -474,7 +480,7 @@ Public Class fuel2form
             Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue
             Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
         End If
-        If entered And Me.Focused Then
+        If entered And Me.ContainsFocus Then
             Buttons(keysitey * 18 + keysitex).Focus()
             Buttons(keysitey * 18 + keysitex).SelectAll()
             entered = False
@@ -515,11 +521,26 @@ Public Class fuel2form
             e.Handled = True
         End If
     End Sub
+    ''' <summary>
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
+    ''' </summary>
     Private Sub gosend()
-        senddataout()
-        RaiseEvent writef2byte()
-        If showingfuel23d Then fuel23dform.update3d()
-        writtencheck = True
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
+                RaiseEvent writef2byte()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingfuel23d Then fuel23dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
 
     Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -531,13 +552,13 @@ Public Class fuel2form
                     changedsite(keysitey * 18 + keysitex) = True
                     Dim x As Integer
                     For x = 0 To 251
+                        If StrComp(Buttons(x).Text, "") = 0 Then
+                            Buttons(x).Text = page7(x)
+                        End If
                         If CDbl(Buttons(x).Text) > max Then
                             max = CInt(Buttons(x).Text)
                         ElseIf (CDbl(Buttons(x).Text) < min) Then
                             min = CInt(Buttons(x).Text)
-                        End If
-                        If StrComp(Buttons(x).Text, "") = 0 Then
-                            Buttons(x).Text = page7(keysitey * 18 + keysitex)
                         End If
                         ' A cell outside 0 to 255 is reset to its stored value. The throw skips
                         ' sending and shows the range message instead.
@@ -567,12 +588,14 @@ Public Class fuel2form
                         changedsite(keysitey * 18 + keysitex) = True
                         If CDbl(Buttons(keysitey * 18 + keysitex).Text) > max Then max = CInt(Buttons(keysitey * 18 + keysitex).Text)
                         ' writtencheck allows only one send thread at a time. Edits made while one
-                        ' runs go out with a later send, since every cell is copied.
+                        ' runs set resend, and gosend sends again.
                         If writtencheck = True Then
                             writtencheck = False
                             gui = New Threading.Thread(AddressOf gosend)
                             gui.IsBackground = True
                             gui.Start()
+                        Else
+                            resend = True
                         End If
                     End If
                     Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -589,6 +612,8 @@ Public Class fuel2form
                             gui = New Threading.Thread(AddressOf gosend)
                             gui.IsBackground = True
                             gui.Start()
+                        Else
+                            resend = True
                         End If
                     End If
                     Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -694,10 +719,12 @@ Public Class fuel2form
             Next
             senddataout()
             ' This check runs again after conversion, because time and duty cycle values can map
-            ' back to raw numbers outside 0 to 255.
+            ' back to raw numbers outside 0 to 255. Such a value is held to 0 to 255, and the cells
+            ' show page7 again in the view's units.
             For x = 0 To 251
                 If (page7(x) > 255 Or (page7(x) < 0)) Then
-                    Buttons(x).Text = page7(x)
+                    page7(x) = Math.Max(0, Math.Min(255, page7(x)))
+                    copydatain()
                     Throw New ArgumentException("Exception")
                 End If
             Next
@@ -752,8 +779,12 @@ Public Class fuel2form
             For x = 0 To 251
                 colval = page5(x Mod 18 + 141)
                 ' This is the inverse of copydatain for view 2. colval must be non-zero here, and
-                ' injres must be non-zero in views 1 and 2.
-                page7(x) = CDbl(Buttons(x).Text) / (0.0833 * colval) / (injres / 1000)
+                ' injres must be non-zero in views 1 and 2. The duty shown is rounded to whole
+                ' numbers, so only a cell that no longer shows what copydatain made of page7 is
+                ' converted back.
+                If Buttons(x).Text <> CStr(CInt(page7(x) * (injres / 1000) * 0.0833 * colval)) Then
+                    page7(x) = CDbl(Buttons(x).Text) / (0.0833 * colval) / (injres / 1000)
+                End If
             Next
         End If
     End Sub
@@ -844,7 +875,8 @@ Public Class fuel2form
         If showingfuel23d Then fuel23dform.drawgraph()
     End Sub
     ''' <summary>
-    ''' Repainting every cell plain green also clears any yellow selection and power run trail.
+    ''' Repainting every cell plain green clears the power run trail; the yellow selection stays
+    ''' while the adjustment window is open.
     ''' </summary>
     Sub CheckColours()
         Try
@@ -852,10 +884,11 @@ Public Class fuel2form
 
             Dim r As Integer = max - min
             For x = 0 To 251
+                If showingmapadjustform And Buttons(x).BackColor.Equals(Color.Yellow) Then Continue For
                 Buttons(x).BackColor = Color.FromArgb(152, 251, 152)
                 Buttons(x).ForeColor = Color.Black
             Next
-            If view = 0 Then
+            If view = 0 And Not (showingmapadjustform And Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow)) Then
                 Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue
                 Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
             End If

@@ -15,6 +15,7 @@ Public Class pwmmap
     Private powerenable As Boolean = False
     Private loadedpage As Boolean = False
     Private writtencheck As Boolean = True
+    Private resend As Boolean = False
     Private prevkeysitex, prevkeysitey As Integer
     Private entered As Boolean = False
     Private minloadsite As Integer = 0
@@ -334,6 +335,7 @@ Public Class pwmmap
     ''' adjustments act on the same cells.
     ''' </summary>
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Decimal) Handles mapadjustform.changeval
+        Try
         For x = 0 To 251
             If Buttons(x).BackColor.Equals(Color.Yellow) Then
                 If func = 0 Then
@@ -356,6 +358,10 @@ Public Class pwmmap
         senddataout()
         RaiseEvent Write()
         If showingpwmmap3d = True Then pwmmap3dform.update3d()
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            MessageBox.Show("PWM duty must be 0 - 100%", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
     ''' <summary>
@@ -476,7 +482,7 @@ Public Class pwmmap
             Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue
             Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
         End If
-        If entered = True And Me.Focused Then
+        If entered = True And Me.ContainsFocus Then
             Buttons(keysitey * 18 + keysitex).Focus()
             Buttons(keysitey * 18 + keysitex).SelectAll()
             entered = False
@@ -529,14 +535,25 @@ Public Class pwmmap
     End Sub
 
     ''' <summary>
-    ''' Runs on its own thread. writtencheck stays False until it ends, so key repeats in the
-    ''' meantime only change the cell text; the next send copies every cell and picks them up.
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
     ''' </summary>
     Private Sub gosend()
-        senddataout()
-        RaiseEvent writepwmbyte()
-        If showingpwmmap3d = True Then pwmmap3dform.update3d()
-        writtencheck = True
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
+                RaiseEvent writepwmbyte()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingpwmmap3d = True Then pwmmap3dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
 
     Public Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -548,13 +565,13 @@ Public Class pwmmap
                 min = 255
                 changedsite(keysitey * 18 + keysitex) = True
                 For x = 0 To 251
+                    If Buttons(x).Text = "" Then
+                        Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
+                    End If
                     If Buttons(x).Text > max Then
                         max = CInt(Buttons(x).Text)
                     ElseIf Buttons(x).Text < min Then
                         min = CInt(Buttons(x).Text)
-                    End If
-                    If Buttons(x).Text = "" Then
-                        Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
                     End If
                     If CDbl(Buttons(x).Text) > 100 Or CDbl(Buttons(x).Text) < 0 Then
                         Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
@@ -580,6 +597,8 @@ Public Class pwmmap
                         gui = New Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -596,6 +615,8 @@ Public Class pwmmap
                         gui = New Threading.Thread(AddressOf gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -810,17 +831,19 @@ Public Class pwmmap
     End Sub
 
     ''' <summary>
-    ''' Repaints every cell plain, which clears any yellow selection, then marks the cursor cell
-    ''' blue.
+    ''' Repaints every cell plain, but for the yellow selection while the adjust form is open, then
+    ''' marks the cursor cell blue.
     ''' </summary>
     Public Sub CheckColours()
         Try
             Dim ctr, easyctr As Integer
             ctr = max - min
             For easyctr = 0 To 251
+                If showingmapadjustform And Buttons(easyctr).BackColor.Equals(Color.Yellow) Then Continue For
                 Buttons(easyctr).BackColor = Color.FromArgb(240, 215, 150)
                 Buttons(easyctr).ForeColor = Color.Black
             Next
+            If showingmapadjustform And Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Exit Try
             Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue
             Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
         Catch

@@ -32,6 +32,7 @@ Public Class spark2form
     Dim powerenable As Boolean = False
     Dim loadedpage As Boolean = False
     Dim writtencheck As Boolean = True
+    Dim resend As Boolean = False
     Dim prevkeysitex, prevkeysitey As Integer
     Dim entered As Boolean = False
     Dim minloadsite As Integer = 0
@@ -423,6 +424,7 @@ Public Class spark2form
 
     Private Sub changevalmapadjust(ByVal func As Integer, ByVal val As Integer) Handles mapadjustform.changeval
         Dim i As Integer
+        Try
 
         For i = 0 To 251
             ' The selection exists only as a yellow BackColor. Every yellow cell is changed here,
@@ -451,6 +453,10 @@ Public Class spark2form
         senddataout()
         RaiseEvent Write()
         If showingspark23d = True Then spark23dform.update3d()
+        Catch ex As Exception
+            ' A cell that is not a number, a blank one included, stops the adjustment.
+            MessageBox.Show("Ignition advance must be 0 - 49 degrees", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
     Sub tracer()
@@ -574,7 +580,7 @@ Public Class spark2form
             Me.Buttons((keysitey * 18) + keysitex).BackColor = System.Drawing.Color.Blue
             Me.Buttons((keysitey * 18) + keysitex).ForeColor = System.Drawing.Color.White
         End If
-        If (entered And Me.Focused) Then
+        If (entered And Me.ContainsFocus) Then
             Buttons((keysitey * 18) + keysitex).Focus()
             Me.Buttons((keysitey * 18) + keysitex).SelectAll()
             entered = False
@@ -620,11 +626,26 @@ Public Class spark2form
         End If
     End Sub
 
+    ''' <summary>
+    ''' Runs on its own thread, so the cells and the 3D view are read and drawn on the window
+    ''' thread through Invoke. A step made while the byte goes out sets resend, and the loop sends
+    ''' again; the window thread reopens the gate, so no step falls between.
+    ''' </summary>
     Private Sub gosend()
-        senddataout()
-        RaiseEvent writes2byte()
-        If showingspark23d = True Then spark23dform.update3d()
-        writtencheck = True
+        Try
+            Do
+                Me.Invoke(New MethodInvoker(AddressOf senddataout))
+                RaiseEvent writes2byte()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                If showingspark23d Then spark23dform.update3d()
+                                                writtencheck = Not resend
+                                                resend = False
+                                            End Sub))
+            Loop Until writtencheck
+        Catch
+            ' A cell that is not a number stops this send; the next step tries again.
+            writtencheck = True
+        End Try
     End Sub
 
     Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -635,12 +656,12 @@ Public Class spark2form
                 min = 255
                 changedsite(keysitey * 18 + keysitex) = 1
                 For i = 0 To 251
+                    If (Buttons(i).Text = "") Then Buttons(i).Text = page6(i)
                     If CDbl(Buttons(i).Text) > max Then
                         max = CInt(Buttons(i).Text)
                     ElseIf CDbl(Buttons(i).Text) < min Then
                         min = CInt(Buttons(i).Text)
                     End If
-                    If (Buttons(i).Text = "") Then Buttons(i).Text = page6(keysitey * 18 + keysitex)
                     ' The loop stops at the first out-of-range cell and reverts only that one. No
                     ' cell reaches page6 on this press.
                     If CDbl(Buttons(i).Text) > 49 Or CDbl(Buttons(i).Text) < 0 Then
@@ -664,13 +685,15 @@ Public Class spark2form
                     changedsite(keysitey * 18 + keysitex) = 1
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > max Then max = CInt(Buttons(keysitey * 18 + keysitex).Text)
                     ' writtencheck is False while a gosend thread runs. Presses in that time still
-                    ' change the cell but start no new send. The next send copies all 252 cells,
-                    ' so no change is dropped.
+                    ' change the cell but start no new send; they set resend, and gosend sends
+                    ' again, so no change is dropped.
                     If writtencheck = True Then
                         writtencheck = False
                         gui = New Thread(AddressOf Me.gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -687,6 +710,8 @@ Public Class spark2form
                         gui = New Thread(AddressOf Me.gosend)
                         gui.IsBackground = True
                         gui.Start()
+                    Else
+                        resend = True
                     End If
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
@@ -920,16 +945,19 @@ Public Class spark2form
     End Sub
 
     ''' <summary>
-    ''' This also clears any selection and power trail.
+    ''' This also clears any power trail, but keeps the yellow selection while the adjust form is
+    ''' open.
     ''' </summary>
     Sub CheckColours()
         Try
             Dim i As Integer
             Dim d As Integer = max - min
             For i = 0 To 251
+                If showingmapadjustform And Me.Buttons(i).BackColor.Equals(Color.Yellow) Then Continue For
                 Me.Buttons(i).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
                 Me.Buttons(i).ForeColor = Color.Black
             Next
+            If showingmapadjustform And Me.Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Exit Try
             Me.Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue
             Me.Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
         Catch

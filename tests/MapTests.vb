@@ -92,6 +92,21 @@ Public Class MapTests
             End Sub)
         ' 100 counts of 0.064 ms is 6.40 ms; at speed site 18 (column 1) the duty is 6.4 * 0.0833 * 18.
         Assert.Equal({"6.40", "10", "100"}, shown)
+        ' Saving in the duty view keeps the page, though the duty shown is rounded to whole percent.
+        Run(Sub() view.SelectedIndex = 2)
+        Raise(window, "OnKeyPress", New KeyPressEventArgs("s"c))
+        Assert.Equal(100, Maps(name).Page()(19))
+        ' A time past 255 counts is refused on save, and the cell shows the largest in ms.
+        Run(Sub()
+                view.SelectedIndex = 1
+                Drag(Cells(window))
+            End Sub)
+        Dim dialog = Program().MdiChildren.OfType(Of mapadjust).Single()
+        Apply(dialog, dialog.RadioButton1, 255)
+        Assert.Equal({"Check value..."}, Answering(Sub() Raise(window, "OnKeyPress", New KeyPressEventArgs("s"c))))
+        Assert.Equal(255, Maps(name).Page()(0))
+        Assert.Equal("16.32", Cells(window)(0).Text)
+        Run(Sub() dialog.Close())
     End Sub
 
     <Theory>
@@ -115,9 +130,36 @@ Public Class MapTests
         Press(window, Keys.PageUp)
         Wait(300)
         Assert.True(Maps(name).Page()(19) > 0)
+        ' A step made while the one before is still going out to the ECU is sent after it.
+        Dim link = GetType(injbase).GetField("link", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Program())
+        Threading.Monitor.Enter(link)
+        Press(window, Keys.PageUp)
+        Wait(100)
+        Press(window, Keys.PageUp)
+        Threading.Monitor.Exit(link)
+        Wait(300)
+        Dim sent = Maps(name).Page()(19)
+        Press(window, Keys.Enter)
+        Assert.Equal(Maps(name).Page()(19), sent)
+        ' A blank cell stops a step's send, and the steps after it is filled go out again.
+        Dim kept = Cells(window)(0).Text
+        Run(Sub() Cells(window)(0).Text = "")
+        Press(window, Keys.PageDown)
+        Wait(300)
+        Run(Sub() Cells(window)(0).Text = kept)
+        Press(window, Keys.PageDown)
         Press(window, Keys.PageDown)
         Wait(300)
         Assert.Equal(0, Maps(name).Page()(19))
+        ' With Trace ECU on, the focus leaves another cell for the key cell at the live site.
+        Run(Sub()
+                Cells(window)(0).Focus()
+                rpmbin = 1 : loadbin = 1
+                Box(Of CheckBox)(window, "CheckBox1").Checked = True
+            End Sub)
+        Wait(200)
+        Run(Sub() Box(Of CheckBox)(window, "CheckBox1").Checked = False)
+        Assert.True(Cells(window)(19).Focused)
         Press(window, Keys.Left)
         Press(window, Keys.Down)
         Assert.Equal({0, 0}, {keysitex, keysitey})
@@ -133,6 +175,12 @@ Public Class MapTests
         Apply(dialog, dialog.RadioButton1, CDec(Maps(name).Typed))
         Assert.Equal({Maps(name).Stored, Maps(name).Stored, 0}, Maps(name).Page().Take(3).ToArray())
         Assert.Equal(Maps(name).Typed, grid(1).Text)
+        ' Enter keeps the selection for the next adjustment; a blank cell is refused, not a crash.
+        Press(window, Keys.Enter)
+        Assert.Equal(Color.Yellow, grid(1).BackColor)
+        Run(Sub() grid(1).Text = "")
+        Assert.Equal({"Check value..."}, Answering(Sub() Apply(dialog, dialog.RadioButton2, 0D)))
+        Run(Sub() grid(1).Text = Maps(name).Typed)
         If name = "afr target" Then
             ' Add and Subtract take an amount, not a ratio: 14.7 + 0.5, then - 0.3.
             Apply(dialog, dialog.RadioButton2, 0.5D)
