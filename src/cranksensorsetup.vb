@@ -66,8 +66,8 @@ Public Class cranksensorsetup
                     CheckBox1.Checked = True
                 End If
                 ' Other wheels keep the angle in two bytes: page5(0)=1, page5(1)=44 gives 300. A
-                ' stored total above 360 throws here, and the rest of the load is skipped.
-                angle.Value = page5(0) * 256 + page5(1)
+                ' stored total above 360 is held to 360, as the box takes no more.
+                angle.Value = Math.Min(page5(0) * 256 + page5(1), angle.Maximum)
             Else
                 If page5(30) = 0 Then
                     RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheel60cw.gif")
@@ -78,7 +78,7 @@ Public Class cranksensorsetup
                     RImage1.Direction = RImage.DirectionEnum.Counter_Clockwise
                     CheckBox1.Checked = True
                 End If
-                angle.Value = page5(0) * 256 + page5(1)
+                angle.Value = Math.Min(page5(0) * 256 + page5(1), angle.Maximum)
             End If
             If renixmode = True Then
                 ' This reduces to -angle, so a correction of +3 turns the picture to -3.
@@ -141,6 +141,7 @@ Public Class cranksensorsetup
     ''' This only swaps the picture; the direction is written to page5(30) when saving.
     ''' </summary>
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        Dim shown As Image = RImage1.Image
         If numcyls(8) = "i" Then
             RImage1.Image = System.Drawing.Image.FromFile(path & "/images/wheelrenix.gif")
             RImage1.Direction = RImage.DirectionEnum.Clockwise
@@ -161,6 +162,8 @@ Public Class cranksensorsetup
                 RImage1.Direction = RImage.DirectionEnum.Clockwise
             End If
         End If
+        ' The picture replaced is let go at once, with its file.
+        If shown IsNot Nothing Then shown.Dispose()
     End Sub
 
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

@@ -195,6 +195,8 @@ Public Class LineGraph
     Public Sub InitializeGraph()
 
         ' Initialize our object variables
+        ' The Graphics of an earlier call is let go; its bitmap may still be the caller's.
+        If objGraphics IsNot Nothing Then objGraphics.Dispose()
         objBitmap = New Bitmap(Width, Height)
         objGraphics = Graphics.FromImage(objBitmap)
 
@@ -271,7 +273,9 @@ Public Class LineGraph
         ' Pixel rows grow downward, so y is subtracted from Height - 5 to put zero at the bottom.
         ' For example, at Height 110 with mult 2, y = 200 becomes 100 and lands on row 5, the top
         ' grid line. Larger values go above it and are cut off.
-        objGraphics.DrawLine(New Pen(New SolidBrush(GraphColor), 1), startx, Height - 5 - y1, endx, Height - 5 - y2)
+        Using brush As New SolidBrush(GraphColor), line As New Pen(brush, 1)
+            objGraphics.DrawLine(line, startx, Height - 5 - y1, endx, Height - 5 - y2)
+        End Using
     End Sub
 
     ''' <summary>
@@ -508,6 +512,8 @@ Public Class LineGraph2
     Public Sub InitializeGraph()
 
         ' Initialize our object variables
+        ' The Graphics of an earlier call is let go; its bitmap may still be the caller's.
+        If objGraphics IsNot Nothing Then objGraphics.Dispose()
         objBitmap = New Bitmap(Width, Height)
         objGraphics = Graphics.FromImage(objBitmap)
 
@@ -562,7 +568,9 @@ Public Class LineGraph2
         ' Scale the y values
         y1 /= ymult
         y2 /= ymult
-        objGraphics.DrawLine(New Pen(New SolidBrush(GraphColor), 1), startx, Height - 5 - y1, endx, Height - 5 - y2)
+        Using brush As New SolidBrush(GraphColor), line As New Pen(brush, 1)
+            objGraphics.DrawLine(line, startx, Height - 5 - y1, endx, Height - 5 - y2)
+        End Using
     End Sub
 
     Private Sub SetYAxis(ByRef objGraphics As Graphics, ByVal iSlices As Single)
@@ -788,6 +796,8 @@ Public Class LineGraph3
     Public Sub InitializeGraph()
 
         ' Initialize our object variables
+        ' The Graphics of an earlier call is let go; its bitmap may still be the caller's.
+        If objGraphics IsNot Nothing Then objGraphics.Dispose()
         objBitmap = New Bitmap(Width, Height)
         objGraphics = Graphics.FromImage(objBitmap)
 
@@ -842,7 +852,9 @@ Public Class LineGraph3
         ' Scale the y values
         y1 /= ymult
         y2 /= ymult
-        objGraphics.DrawLine(New Pen(New SolidBrush(GraphColor), 1), startx, Height - 5 - y1, endx, Height - 5 - y2)
+        Using brush As New SolidBrush(GraphColor), line As New Pen(brush, 1)
+            objGraphics.DrawLine(line, startx, Height - 5 - y1, endx, Height - 5 - y2)
+        End Using
     End Sub
 
     Private Sub SetYAxis(ByRef objGraphics As Graphics, ByVal iSlices As Single)
@@ -1068,6 +1080,8 @@ Public Class LineGraph4
     Public Sub InitializeGraph()
 
         ' Initialize our object variables
+        ' The Graphics of an earlier call is let go; its bitmap may still be the caller's.
+        If objGraphics IsNot Nothing Then objGraphics.Dispose()
         objBitmap = New Bitmap(Width, Height)
         objGraphics = Graphics.FromImage(objBitmap)
 
@@ -1122,7 +1136,9 @@ Public Class LineGraph4
         ' Scale the y values
         y1 /= ymult
         y2 /= ymult
-        objGraphics.DrawLine(New Pen(New SolidBrush(GraphColor), 1), startx, Height - 5 - y1, endx, Height - 5 - y2)
+        Using brush As New SolidBrush(GraphColor), line As New Pen(brush, 1)
+            objGraphics.DrawLine(line, startx, Height - 5 - y1, endx, Height - 5 - y2)
+        End Using
     End Sub
 
     Private Sub SetYAxis(ByRef objGraphics As Graphics, ByVal iSlices As Single)
