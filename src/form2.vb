@@ -520,11 +520,11 @@ Public Class Form2
     End Sub
     Private Sub catchkeys2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' KeyPreview is on, so the form sees every key before the cell. s or S saves; apart from
-        ' digits and backspace (Chr(8)), nothing reaches the cells.
+        ' digits and backspace, nothing reaches the cells.
         If StrComp(e.KeyChar, "s") = 0 Or StrComp(e.KeyChar, "S") = 0 Then
             Button1_Click(Button1456, e)
             e.Handled = True
-        ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8)) Then
+        ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
             e.Handled = True
         End If
     End Sub
@@ -552,7 +552,7 @@ Public Class Form2
     Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Keyboard editing works only in the Incremental view; the other views are read-only.
         If view = 0 Then
-            If e.KeyCode = 13 Then 'Enter
+            If e.KeyCode = Keys.Enter Then
                 Try
                     max = 0 : min = 255
                     ' Enter checks the whole grid, not just the current cell. A value outside
@@ -586,7 +586,7 @@ Public Class Form2
                         System.Windows.Forms.MessageBox.Show("Duty cycle out of range", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 End Try
-            ElseIf e.KeyCode = 33 Then 'page up
+            ElseIf e.KeyCode = Keys.PageUp Then
                 Try
                     If CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) < 255 Then
                         Buttons(Module1.keysitey * 18 + Module1.keysitex).Text = CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) + 1
@@ -606,7 +606,7 @@ Public Class Form2
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).SelectAll()
                 Catch
                 End Try
-            ElseIf e.KeyCode = 34 Then 'page down
+            ElseIf e.KeyCode = Keys.PageDown Then
                 Try
                     If CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) > 0 Then
                         Buttons(Module1.keysitey * 18 + Module1.keysitex).Text = CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) - 1
@@ -624,7 +624,7 @@ Public Class Form2
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).SelectAll()
                 Catch ex As Exception
                 End Try
-            ElseIf e.KeyCode = 39 Then 'arrow right
+            ElseIf e.KeyCode = Keys.Right Then
                 Try
                     ' This local max is only the column limit and hides the field max used for the
                     ' value range. With partial access the cursor stops at column 2, the last one
@@ -651,7 +651,7 @@ Public Class Form2
                 Catch
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).Text = Module1.page0(Module1.keysitey * 18 + Module1.keysitex)
                 End Try
-            ElseIf e.KeyCode = 37 Then 'arrow left
+            ElseIf e.KeyCode = Keys.Left Then
                 Try
                     If Module1.keysitex > 0 Then
                         If CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) > 255 Or CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) < 0 Then
@@ -670,7 +670,7 @@ Public Class Form2
                 Catch
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).Text = Module1.page0(Module1.keysitey * 18 + Module1.keysitex)
                 End Try
-            ElseIf e.KeyCode = 38 Then 'arrow up
+            ElseIf e.KeyCode = Keys.Up Then
                 Try
                     ' Up raises keysitey because row 0 is the bottom line; maxloadsite and
                     ' minloadsite bound it to 0..13.
@@ -692,7 +692,7 @@ Public Class Form2
                 Catch
                     Buttons(Module1.keysitey * 18 + Module1.keysitex).Text = Module1.page0(Module1.keysitey * 18 + Module1.keysitex)
                 End Try
-            ElseIf e.KeyCode = 40 Then 'arrow down
+            ElseIf e.KeyCode = Keys.Down Then
                 Try
                     If Module1.keysitey > minloadsite Then
                         If CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) > 255 Or CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) < 0 Then

@@ -619,7 +619,7 @@ Public Class form4
             Button1_Click(Button1456, e)
             e.Handled = True
 
-        ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ChrW(8)) Then
+        ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
             e.Handled = True
         End If
 

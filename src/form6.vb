@@ -576,7 +576,7 @@ Public Class form6
         If CStr(e.KeyChar) = "s" Or CStr(e.KeyChar) = "S" Then
             Button1_Click(Button1456, e)
             e.Handled = True
-        ElseIf Char.IsDigit(e.KeyChar) = False And e.KeyChar <> ChrW(Keys.Back) Then
+        ElseIf Char.IsDigit(e.KeyChar) = False And e.KeyChar <> ControlChars.Back Then
             e.Handled = True
             Return
         End If

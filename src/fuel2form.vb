@@ -517,7 +517,7 @@ Public Class fuel2form
         If StrComp(e.KeyChar, "s") = 0 Or StrComp(e.KeyChar, "S") = 0 Then
             Button1_Click(Button1456, e)
             e.Handled = True
-        ElseIf Not (Char.IsDigit(e.KeyChar) Or (e.KeyChar = Microsoft.VisualBasic.ChrW(8))) Then
+        ElseIf Not (Char.IsDigit(e.KeyChar) Or (e.KeyChar = ControlChars.Back)) Then
             e.Handled = True
         End If
     End Sub

@@ -529,7 +529,7 @@ Public Class pwmmap
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
             Button1_Click(Button1456, e)
             e.Handled = True
-        ElseIf Not (Char.IsDigit(e.KeyChar) Or AscW(e.KeyChar) = 8) Then
+        ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
             e.Handled = True
         End If
     End Sub

@@ -616,7 +616,7 @@ Public Class spark2form
     Private Sub catchkeys2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' KeyPreview sends keys here first. Only digits and backspace reach the cells, so typed
         ' values are non-negative integers. The s key saves.
-        If Char.IsDigit(e.KeyChar) = False And e.KeyChar <> Chr(8) Then
+        If Char.IsDigit(e.KeyChar) = False And e.KeyChar <> ControlChars.Back Then
             If (e.KeyChar) = "s" Or (e.KeyChar) = "S" Then
                 Button1_Click(Button1456, e)
                 e.Handled = True
@@ -649,7 +649,7 @@ Public Class spark2form
     End Sub
 
     Sub catchkeys(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        If e.KeyCode = 13 Then ' Enter
+        If e.KeyCode = Keys.Enter Then
             Try
                 Dim i As Integer
                 max = 0
@@ -678,7 +678,7 @@ Public Class spark2form
             Catch ex As Exception
                 MessageBox.Show("Ignition advance must be 0 - 49 degrees", "Check value...", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
-        ElseIf e.KeyCode = 33 Then ' Page up
+        ElseIf e.KeyCode = Keys.PageUp Then
             Try
                 If CDbl(Buttons(keysitey * 18 + keysitex).Text) < 49 Then
                     Buttons(keysitey * 18 + keysitex).Text = CDbl(Buttons(keysitey * 18 + keysitex).Text) + 1
@@ -699,7 +699,7 @@ Public Class spark2form
                 Buttons(keysitey * 18 + keysitex).SelectAll()
             Catch
             End Try
-        ElseIf e.KeyCode = 34 Then ' Page down
+        ElseIf e.KeyCode = Keys.PageDown Then
             Try
                 If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 0 Then
                     Buttons(keysitey * 18 + keysitex).Text = CDbl(Buttons(keysitey * 18 + keysitex).Text) - 1
@@ -717,7 +717,7 @@ Public Class spark2form
                 Buttons(keysitey * 18 + keysitex).SelectAll()
             Catch ex As Exception
             End Try
-        ElseIf e.KeyCode = 39 Then ' Right-arrow
+        ElseIf e.KeyCode = Keys.Right Then
             Try
                 Dim l As Integer
                 ' This matches the Panel6 cover; Left needs no such limit.
@@ -746,7 +746,7 @@ Public Class spark2form
             Catch
                 Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
             End Try
-        ElseIf e.KeyCode = 37 Then ' Left-arrow
+        ElseIf e.KeyCode = Keys.Left Then
             Try
                 If keysitex > 0 Then
                     If (CDbl(Buttons(keysitey * 18 + keysitex).Text) > 49 Or _
@@ -767,7 +767,7 @@ Public Class spark2form
             Catch
                 Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
             End Try
-        ElseIf e.KeyCode = 38 Then ' Up-arrow
+        ElseIf e.KeyCode = Keys.Up Then
             Try
                 If keysitey < maxloadsite Then
                     If (CDbl(Buttons(keysitey * 18 + keysitex).Text) > 49 Or _
@@ -788,7 +788,7 @@ Public Class spark2form
             Catch
                 Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
             End Try
-        ElseIf e.KeyCode = 40 Then ' Down-arrow
+        ElseIf e.KeyCode = Keys.Down Then
             Try
                 If keysitey > minloadsite Then
                     If (CDbl(Buttons(keysitey * 18 + keysitex).Text) > 49 Or _
