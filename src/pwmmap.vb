@@ -339,16 +339,16 @@ Public Class pwmmap
         For x = 0 To 251
             If Buttons(x).BackColor.Equals(Color.Yellow) Then
                 If func = 0 Then
-                    Buttons(x).Text = FormatNumber(val, 1, -2, -2, -2)
+                    Buttons(x).Text = FormatNumber(val, 1)
                 ElseIf func = 1 Then
                     If CDbl(Buttons(x).Text) + Convert.ToDouble(val) < 100.5 Then
-                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) + Convert.ToDouble(val), 1, -2, -2, -2)
+                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) + Convert.ToDouble(val), 1)
                     Else
                         Buttons(x).Text = 100
                     End If
                 ElseIf func = 2 Then
                     If CDbl(Buttons(x).Text) - Convert.ToDouble(val) >= 0 Then
-                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) - Convert.ToDouble(val), 1, -2, -2, -2)
+                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) - Convert.ToDouble(val), 1)
                     Else
                         Buttons(x).Text = 0
                     End If
@@ -566,7 +566,7 @@ Public Class pwmmap
                 changedsite(keysitey * 18 + keysitex) = True
                 For x = 0 To 251
                     If Buttons(x).Text = "" Then
-                        Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
+                        Buttons(x).Text = FormatNumber(page4(x) / 2, 1)
                     End If
                     If Buttons(x).Text > max Then
                         max = CInt(Buttons(x).Text)
@@ -574,7 +574,7 @@ Public Class pwmmap
                         min = CInt(Buttons(x).Text)
                     End If
                     If CDbl(Buttons(x).Text) > 100 Or CDbl(Buttons(x).Text) < 0 Then
-                        Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
+                        Buttons(x).Text = FormatNumber(page4(x) / 2, 1)
                         Throw New ArgumentException("Exception")
                     End If
                 Next
@@ -589,7 +589,7 @@ Public Class pwmmap
             Try
                 ' One step is 0.5 %, one stored unit. 99.5 steps to 100, and 100 does not step.
                 If CDbl(Buttons(keysitey * 18 + keysitex).Text) < 100 Then
-                    Buttons(keysitey * 18 + keysitex).Text = FormatNumber(CDbl(Buttons(keysitey * 18 + keysitex).Text) + 0.5, 1, -2, -2, -2)
+                    Buttons(keysitey * 18 + keysitex).Text = FormatNumber(CDbl(Buttons(keysitey * 18 + keysitex).Text) + 0.5, 1)
                     changedsite(keysitey * 18 + keysitex) = True
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > max Then max = CInt(Buttons(keysitey * 18 + keysitex).Text)
                     If writtencheck = True Then
@@ -607,7 +607,7 @@ Public Class pwmmap
         ElseIf e.KeyCode = Keys.PageDown Then
             Try
                 If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 0 Then
-                    Buttons(keysitey * 18 + keysitex).Text = FormatNumber(CDbl(Buttons(keysitey * 18 + keysitex).Text) - 0.5, 1, -2, -2, -2)
+                    Buttons(keysitey * 18 + keysitex).Text = FormatNumber(CDbl(Buttons(keysitey * 18 + keysitex).Text) - 0.5, 1)
                     changedsite(keysitey * 18 + keysitex) = True
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) < min Then min = CInt(Buttons(keysitey * 18 + keysitex).Text)
                     If writtencheck = True Then
@@ -629,7 +629,7 @@ Public Class pwmmap
                 ' and the cursor stays put.
                 If keysitex < 17 Then
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 100 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
-                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
                     End If
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(240, 215, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
@@ -642,13 +642,13 @@ Public Class pwmmap
                 Buttons(keysitey * 18 + keysitex).Focus()
                 Buttons(keysitey * 18 + keysitex).SelectAll()
             Catch
-                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
             End Try
         ElseIf e.KeyCode = Keys.Left Then
             Try
                 If keysitex > 0 Then
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 100 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
-                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
                     End If
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(240, 215, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
@@ -661,7 +661,7 @@ Public Class pwmmap
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
             Catch
-                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
             End Try
         ElseIf e.KeyCode = Keys.Up Then
             Try
@@ -669,7 +669,7 @@ Public Class pwmmap
                 ' minloadsite.
                 If keysitey < maxloadsite Then
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 100 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
-                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
                     End If
                     Dim ctr As Integer = max - min
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(240, 215, 150)
@@ -683,13 +683,13 @@ Public Class pwmmap
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
             Catch ex As Exception
-                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
             End Try
         ElseIf e.KeyCode = Keys.Down Then
             Try
                 If keysitey > minloadsite Then
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 100 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
-                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                        Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
                     End If
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(240, 215, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
@@ -703,7 +703,7 @@ Public Class pwmmap
                 End If
                 Buttons(keysitey * 18 + keysitex).SelectAll()
             Catch
-                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1, -2, -2, -2)
+                Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
             End Try
         End If
     End Sub
@@ -717,14 +717,14 @@ Public Class pwmmap
         Try
             For x = 0 To 251
                 If CDbl(Buttons(x).Text) > 100 Or CDbl(Buttons(x).Text) < 0 Then
-                    Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
+                    Buttons(x).Text = FormatNumber(page4(x) / 2, 1)
                     Throw New ArgumentException("Exception")
                 End If
             Next
             senddataout()
             For x = 0 To 251
                 If page4(x) > 200 Or page4(x) < 0 Then
-                    Buttons(x).Text = FormatNumber(page4(x) / 2, 1, -2, -2, -2)
+                    Buttons(x).Text = FormatNumber(page4(x) / 2, 1)
                     Throw New ArgumentException("Exception")
                 End If
             Next
@@ -742,7 +742,7 @@ Public Class pwmmap
     ''' </summary>
     Private Sub copydatain()
         For x = 0 To 251
-            Buttons(x).Text = FormatNumber((page4(x) / 2), 1, -2, -2, -2)
+            Buttons(x).Text = FormatNumber((page4(x) / 2), 1)
         Next
     End Sub
 
