@@ -261,10 +261,10 @@ Public Class form6
                 ' repainted in the base colour to shrink the rectangle.
                 If dragsite Mod 18 <= startdragsite Mod 18 Then
                     For i = 0 To CInt((dragsite / 18) - 0.49) - CInt((startdragsite / 18) - 0.49)
-                        Buttons(dragsite - 1 - (18 * i)).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite - 1 - (18 * i)).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                     For i = 0 To CInt((startdragsite / 18) - 0.49) - CInt((dragsite / 18) - 0.49)
-                        Buttons(dragsite - 1 + (18 * i)).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite - 1 + (18 * i)).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                 End If
             ElseIf mouseposx < -9 + rowctr And dragsite Mod 18 > 0 Then
@@ -282,10 +282,10 @@ Public Class form6
 
                 If dragsite Mod 18 >= startdragsite Mod 18 Then
                     For i = 0 To CInt((dragsite / 18) - 0.49) - CInt((startdragsite / 18) - 0.49)
-                        Buttons(dragsite + 1 - (18 * i)).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite + 1 - (18 * i)).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                     For i = 0 To CInt((startdragsite / 18) - 0.49) - CInt((dragsite / 18) - 0.49)
-                        Buttons(dragsite + 1 + (18 * i)).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite + 1 + (18 * i)).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                 End If
             End If
@@ -304,10 +304,10 @@ Public Class form6
 
                 If CInt((dragsite / 18) - 0.49) <= CInt((startdragsite / 18) - 0.49) Then
                     For i = 0 To (dragsite Mod 18) - (startdragsite Mod 18)
-                        Buttons(dragsite - 18 - i).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite - 18 - i).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                     For i = 0 To (startdragsite Mod 18) - (dragsite Mod 18)
-                        Buttons(dragsite - 18 + i).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite - 18 + i).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                 End If
             ElseIf mouseposy > 19 + colctr And CInt((dragsite / 18) - 0.49) > 0 Then
@@ -323,10 +323,10 @@ Public Class form6
 
                 If CInt((dragsite / 18) - 0.49) >= CInt((startdragsite / 18) - 0.49) Then
                     For i = 0 To (dragsite Mod 18) - (startdragsite Mod 18)
-                        Buttons(dragsite + 18 - i).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite + 18 - i).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                     For i = 0 To (startdragsite Mod 18) - (dragsite Mod 18)
-                        Buttons(dragsite + 18 + i).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                        Buttons(dragsite + 18 + i).BackColor = Color.FromArgb(190, 215, 255)
                     Next
                 End If
             End If
@@ -360,7 +360,7 @@ Public Class form6
 
         Dim t As Integer
         For t = 0 To 251
-            Buttons(t).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+            Buttons(t).BackColor = Color.FromArgb(190, 215, 255)
         Next
         ' Clearing dragged lets X_Click select cells again. While it is set, clicks are ignored so
         ' the selection stays.
@@ -497,17 +497,17 @@ Public Class form6
         ' trail. Without it, the previous cell returns to the base colour.
         If powerenable = False Then
             If Buttons(prevkeysitey * 18 + prevkeysitex).BackColor.Equals(Color.Yellow) = False Then
-                Buttons(prevkeysitey * 18 + prevkeysitex).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                Buttons(prevkeysitey * 18 + prevkeysitex).BackColor = Color.FromArgb(190, 215, 255)
                 Buttons(prevkeysitey * 18 + prevkeysitex).ForeColor = Color.Black
             End If
         Else
             If Buttons(prevkeysitey * 18 + prevkeysitex).BackColor.Equals(Color.Yellow) = False Then
-                Buttons(prevkeysitey * 18 + prevkeysitex).BackColor = Color.FromArgb(Math.Abs(90), Math.Abs(115), Math.Abs(155))
+                Buttons(prevkeysitey * 18 + prevkeysitex).BackColor = Color.FromArgb(90, 115, 155)
                 Buttons(prevkeysitey * 18 + prevkeysitex).ForeColor = Color.Black
             End If
 
             If Buttons(loadbin * 18 + rpmbin).BackColor.Equals(Color.Yellow) = False Then
-                Buttons(loadbin * 18 + rpmbin).BackColor = Color.FromArgb(Math.Abs(90), Math.Abs(115), Math.Abs(155))
+                Buttons(loadbin * 18 + rpmbin).BackColor = Color.FromArgb(90, 115, 155)
             End If
         End If
 
@@ -552,7 +552,7 @@ Public Class form6
             Dim i As Integer
             For i = 0 To 251
                 If Sender Is Buttons(i) Then
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(190, 215, 255)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
 
                     keysitex = i Mod 18
@@ -696,7 +696,7 @@ Public Class form6
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 358 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
                         Buttons(keysitey * 18 + keysitex).Text = (page2(keysitey * 18 + keysitex) * 2)
                     End If
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(190, 215, 255)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
 
                     keysitex += 1
@@ -720,7 +720,7 @@ Public Class form6
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 358 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
                         Buttons(keysitey * 18 + keysitex).Text = (page2(keysitey * 18 + keysitex) * 2)
                     End If
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(190, 215, 255)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
 
                     keysitex -= 1
@@ -745,7 +745,7 @@ Public Class form6
                     End If
 
                     Dim diff As Integer = max - min
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(190, 215, 255)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
 
                     keysitey += 1
@@ -769,7 +769,7 @@ Public Class form6
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 358 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
                         Buttons(keysitey * 18 + keysitex).Text = (page2(keysitey * 18 + keysitex) * 2)
                     End If
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(190, 215, 255)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
 
                     keysitey -= 1
@@ -941,7 +941,7 @@ Public Class form6
             Dim i As Integer
             For i = 0 To 251
                 If showingmapadjustform And Buttons(i).BackColor.Equals(Color.Yellow) Then Continue For
-                Buttons(i).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                Buttons(i).BackColor = Color.FromArgb(190, 215, 255)
                 Buttons(i).ForeColor = Color.Black
             Next
             ' Resetting every cell clears the power-run trail; the yellow selection stays while the
@@ -995,7 +995,7 @@ Public Class form6
             Dim t As Integer
             ' Turning power run off repaints every cell to drop the trail.
             For t = 0 To 251
-                Buttons(t).BackColor = Color.FromArgb(Math.Abs(190), Math.Abs(215), Math.Abs(255))
+                Buttons(t).BackColor = Color.FromArgb(190, 215, 255)
                 Buttons(t).ForeColor = Color.Black
             Next
         End If

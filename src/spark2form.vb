@@ -91,56 +91,56 @@ Public Class spark2form
         ' Panels 1, 3, 4 and 6 mark the rpm position above and below the row. Panels 0, 2, 5 and 7
         ' mark the load position left and right of the column.
         lines(0) = New System.Windows.Forms.Panel
-        lines(0).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(0).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(0).Left = 79
         lines(0).Top = 350
         lines(0).Width = 5
         lines(0).Height = 3
 
         lines(1) = New System.Windows.Forms.Panel
-        lines(1).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(1).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(1).Left = 103
         lines(1).Top = 337
         lines(1).Width = 3
         lines(1).Height = 5
 
         lines(2) = New System.Windows.Forms.Panel
-        lines(2).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(2).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(2).Left = 124
         lines(2).Top = 350
         lines(2).Width = 5
         lines(2).Height = 3
 
         lines(3) = New System.Windows.Forms.Panel
-        lines(3).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(3).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(3).Left = 103
         lines(3).Top = 362
         lines(3).Width = 3
         lines(3).Height = 5
 
         lines(4) = New System.Windows.Forms.Panel
-        lines(4).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(4).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(4).Left = 104
         lines(4).Top = 362
         lines(4).Width = 1
         lines(4).Height = 7
 
         lines(5) = New System.Windows.Forms.Panel
-        lines(5).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(5).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(5).Left = 124
         lines(5).Top = 351
         lines(5).Width = 7
         lines(5).Height = 1
 
         lines(6) = New System.Windows.Forms.Panel
-        lines(6).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(6).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(6).Left = 104
         lines(6).Top = 335
         lines(6).Width = 1
         lines(6).Height = 7
 
         lines(7) = New System.Windows.Forms.Panel
-        lines(7).BackColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        lines(7).BackColor = System.Drawing.Color.FromArgb(0, 0, 0)
         lines(7).Left = 77
         lines(7).Top = 351
         lines(7).Width = 7
@@ -272,13 +272,13 @@ Public Class spark2form
                     ' back to the base colour 255,150,150.
                     rowsbelowstart = (dragsite \ 18) - (startdragsite \ 18)
                     For dec_rowctr = 0 To rowsbelowstart
-                        Me.Buttons(dragsite - 1 - (18 * (dec_rowctr))).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Me.Buttons(dragsite - 1 - (18 * (dec_rowctr))).BackColor = Color.FromArgb(255, 150, 150)
                     Next
 
                     'Unhighlight in the rows above
                     rowsabovestart = (startdragsite \ 18) - (dragsite \ 18)
                     For inc_rowctr = 0 To rowsabovestart
-                        Me.Buttons(dragsite - 1 + (18 * inc_rowctr)).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Me.Buttons(dragsite - 1 + (18 * inc_rowctr)).BackColor = Color.FromArgb(255, 150, 150)
                     Next
                 End If
             ElseIf a < (-9 + rowctr) And dragsite Mod 18 > 0 Then 'Moving to the left**********************************************
@@ -303,13 +303,13 @@ Public Class spark2form
                 If dragsite Mod 18 >= startdragsite Mod 18 Then
                     rowsbelowstart = (dragsite \ 18) - (startdragsite \ 18)
                     For inc_rowctr = 0 To rowsbelowstart
-                        Me.Buttons(dragsite + 1 - (18 * inc_rowctr)).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Me.Buttons(dragsite + 1 - (18 * inc_rowctr)).BackColor = Color.FromArgb(255, 150, 150)
                     Next
 
                     'Unhighlight in the rows above
                     rowsabovestart = (startdragsite \ 18) - (dragsite \ 18)
                     For inc_rowctr = 0 To rowsabovestart
-                        Me.Buttons(dragsite + 1 + (18 * inc_rowctr)).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Me.Buttons(dragsite + 1 + (18 * inc_rowctr)).BackColor = Color.FromArgb(255, 150, 150)
                     Next
 
                 End If
@@ -341,13 +341,13 @@ Public Class spark2form
                     'UnHighlight in the rows to the right
                     rowsrightstart = (dragsite Mod 18) - (startdragsite Mod 18)
                     For rowsinc_rowctr = 0 To rowsrightstart
-                        Buttons(dragsite - 18 - rowsinc_rowctr).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Buttons(dragsite - 18 - rowsinc_rowctr).BackColor = Color.FromArgb(255, 150, 150)
                     Next
 
                     'UnHighlight in the rows to the left
                     rowsleftstart = (startdragsite Mod 18) - (dragsite Mod 18)
                     For rowsdec_rowctr = 0 To rowsleftstart
-                        Buttons(dragsite - 18 + rowsdec_rowctr).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Buttons(dragsite - 18 + rowsdec_rowctr).BackColor = Color.FromArgb(255, 150, 150)
                     Next
                 End If
             ElseIf b > (19 + colctr) And (dragsite \ 18) > 0 Then 'Moving down ****************************************************
@@ -373,13 +373,13 @@ Public Class spark2form
                     'Unhighlight in the rows to the right
                     rowsrightstart = (dragsite Mod 18) - (startdragsite Mod 18)
                     For rowsinc_rowctr = 0 To rowsrightstart
-                        Buttons(dragsite + 18 - rowsinc_rowctr).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Buttons(dragsite + 18 - rowsinc_rowctr).BackColor = Color.FromArgb(255, 150, 150)
                     Next
 
                     'Unhighlight in the rows to the left
                     rowsleftstart = (startdragsite Mod 18) - (dragsite Mod 18)
                     For rowsdec_rowctr = 0 To rowsleftstart
-                        Buttons(dragsite + 18 + rowsdec_rowctr).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                        Buttons(dragsite + 18 + rowsdec_rowctr).BackColor = Color.FromArgb(255, 150, 150)
                     Next
                 End If
             End If
@@ -417,7 +417,7 @@ Public Class spark2form
         Dim i As Integer
 
         For i = 0 To 251
-            Me.Buttons(i).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+            Me.Buttons(i).BackColor = Color.FromArgb(255, 150, 150)
         Next
         dragged = False
     End Sub
@@ -555,16 +555,16 @@ Public Class spark2form
             ' Power run leaves a dark red trail on every cell the cursor has left, until CheckBox2
             ' is cleared. Yellow cells are never repainted.
             If Me.Buttons((prevkeysitey * 18) + prevkeysitex).BackColor.Equals(System.Drawing.Color.Yellow) = False Then
-                Me.Buttons((prevkeysitey * 18) + prevkeysitex).BackColor = System.Drawing.Color.FromArgb(CType(CType(255, System.Byte), Integer), CType(CType(150, System.Byte), Integer), CType(CType(150, System.Byte), Integer))
+                Me.Buttons((prevkeysitey * 18) + prevkeysitex).BackColor = System.Drawing.Color.FromArgb(255, 150, 150)
                 Me.Buttons((prevkeysitey * 18) + prevkeysitex).ForeColor = System.Drawing.Color.Black
             End If
         Else
             If Me.Buttons((prevkeysitey * 18) + prevkeysitex).BackColor.Equals(System.Drawing.Color.Yellow) = False Then
-                Me.Buttons((prevkeysitey * 18) + prevkeysitex).BackColor = System.Drawing.Color.FromArgb(CType(CType(155, System.Byte), Integer), CType(CType(50, System.Byte), Integer), CType(CType(50, System.Byte), Integer))
+                Me.Buttons((prevkeysitey * 18) + prevkeysitex).BackColor = System.Drawing.Color.FromArgb(155, 50, 50)
                 Me.Buttons((prevkeysitey * 18) + prevkeysitex).ForeColor = System.Drawing.Color.Black
             End If
             If Me.Buttons(loadbin * 18 + rpmbin).BackColor.Equals(System.Drawing.Color.Yellow) = False Then
-                Me.Buttons(loadbin * 18 + rpmbin).BackColor = System.Drawing.Color.FromArgb(CType(CType(155, System.Byte), Integer), CType(CType(50, System.Byte), Integer), CType(CType(50, System.Byte), Integer))
+                Me.Buttons(loadbin * 18 + rpmbin).BackColor = System.Drawing.Color.FromArgb(155, 50, 50)
             End If
         End If
         ' With trace on, the engine cell replaces keysite every 35 ms, overriding arrow key moves.
@@ -598,7 +598,7 @@ Public Class spark2form
         If dragged = True Then Exit Sub
         For i = 0 To 251
             If Sender Is Me.Buttons(i) Then
-                Me.Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                Me.Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(255, 150, 150)
                 Me.Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                 keysitex = (i Mod 18)
                 keysitey = ((i) \ 18)
@@ -732,7 +732,7 @@ Public Class spark2form
                                         CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0) Then
                         Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
                     End If
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(CType(CType(255, System.Byte), Integer), CType(CType(150, System.Byte), Integer), CType(CType(150, System.Byte), Integer))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(255, 150, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitex = keysitex + 1
 
@@ -753,7 +753,7 @@ Public Class spark2form
                                          CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0) Then
                         Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
                     End If
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(CType(CType(255, System.Byte), Integer), CType(CType(150, System.Byte), Integer), CType(CType(150, System.Byte), Integer))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(255, 150, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitex = keysitex - 1
                     prevkeysitex = keysitex
@@ -775,7 +775,7 @@ Public Class spark2form
                         Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
                     End If
                     Dim d As Integer = max - min
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(CType(CType(255, System.Byte), Integer), CType(CType(150, System.Byte), Integer), CType(CType(150, System.Byte), Integer))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(255, 150, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitey = keysitey + 1
                     prevkeysitey = keysitey
@@ -795,7 +795,7 @@ Public Class spark2form
                         CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0) Then
                         Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
                     End If
-                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(CType(CType(255, System.Byte), Integer), CType(CType(150, System.Byte), Integer), CType(CType(150, System.Byte), Integer))
+                    Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(255, 150, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitey = keysitey - 1
                     prevkeysitey = keysitey
@@ -954,7 +954,7 @@ Public Class spark2form
             Dim d As Integer = max - min
             For i = 0 To 251
                 If showingmapadjustform And Me.Buttons(i).BackColor.Equals(Color.Yellow) Then Continue For
-                Me.Buttons(i).BackColor = Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(150, Byte), Integer))
+                Me.Buttons(i).BackColor = Color.FromArgb(255, 150, 150)
                 Me.Buttons(i).ForeColor = Color.Black
             Next
             If showingmapadjustform And Me.Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Exit Try
@@ -1008,7 +1008,7 @@ Public Class spark2form
             powerenable = False
             Dim i As Integer
             For i = 0 To 251
-                Buttons(i).BackColor = Color.FromArgb(CType(CType(255, System.Byte), Integer), CType(CType(150, System.Byte), Integer), CType(CType(150, System.Byte), Integer))
+                Buttons(i).BackColor = Color.FromArgb(255, 150, 150)
                 Buttons(i).ForeColor = Color.Black
             Next
         End If
