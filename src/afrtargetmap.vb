@@ -184,9 +184,6 @@ Public Class afrtargetmap
         If dragging Then
             Dim site, xpos, ypos As Integer
 
-            Dim y As Integer = dragsite Mod 18
-            Dim i As Integer = (dragsite / 18) - 0.49
-
             xpos = CStr(e.X)
             ypos = CStr(e.Y)
 
@@ -691,8 +688,6 @@ Public Class afrtargetmap
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 19.9 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 10 Then
                         Buttons(keysitey * 18 + keysitex).Text = FormatNumber(10 + page8(keysitey * 18 + keysitex) * 0.0392, 1)
                     End If
-                    Dim x As Integer
-                    x = max - min
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(200, 200, 255) : Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitey += 1
                     prevkeysitey = keysitey : entered = True
@@ -853,8 +848,6 @@ Public Class afrtargetmap
 
     Sub CheckColours()
         Try
-            Dim c As Integer
-            c = max - min
             For x = 0 To 251
                 ' Every cell is reset but the yellow drag selection, while the adjust form is open.
                 If Not (showingmapadjustform And Buttons(x).BackColor.Equals(Color.Yellow)) Then Buttons(x).BackColor = Color.FromArgb(200, 200, 255) : Buttons(x).ForeColor = Color.Black

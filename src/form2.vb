@@ -203,8 +203,6 @@ Public Class Form2
     End Sub
     Public Sub moveover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If dragging = True Then
-            Dim column As Integer = dragsite Mod 18
-            Dim row As Integer = (dragsite / 18) - 0.49
             Dim x, y As Integer
             x = e.X.ToString
             y = e.Y.ToString
@@ -678,7 +676,6 @@ Public Class Form2
                         If CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) > 255 Or CDbl(Buttons(Module1.keysitey * 18 + Module1.keysitex).Text) < 0 Then
                             Buttons(Module1.keysitey * 18 + Module1.keysitex).Text = Module1.page0(Module1.keysitey * 18 + Module1.keysitex)
                         End If
-                        Dim diff As Integer = max - min
                         Buttons(Module1.keysitey * 18 + Module1.keysitex).BackColor = Color.FromArgb(152, 251, 152)
                         Buttons(Module1.keysitey * 18 + Module1.keysitex).ForeColor = Color.Black
                         Module1.keysitey = Module1.keysitey + 1
@@ -879,7 +876,6 @@ Public Class Form2
     ''' </summary>
     Sub CheckColours()
         Try
-            Dim diff As Integer = max - min
             Dim loop1 As Integer
 
             For loop1 = 0 To 251

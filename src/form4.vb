@@ -233,10 +233,6 @@ Public Class form4
         Dim y As Integer
         If dragging Then
 
-            Dim rowcount As Integer = dragsite Mod (18)
-            Dim columncount As Integer = (dragsite / 18) - 0.49
-
-
             ' The pressed cell captures the mouse during a drag, so e.X and e.Y are measured from
             ' the anchor cell's top-left corner even when the pointer is over other cells.
             x = e.X.ToString
@@ -791,7 +787,6 @@ Public Class form4
                     If CDbl(Buttons((keysitey * 18) + keysitex).Text) > 49 Or CDbl(Buttons((keysitey * 18) + keysitex).Text) < 0 Then
                         Buttons((keysitey * 18) + keysitex).Text = CStr(page1((keysitey * 18) + keysitex))
                     End If
-                    Dim temp As Integer = max - min
                     Buttons((keysitey * 18) + keysitex).BackColor = (System.Drawing.Color.FromArgb(255, 150, 150))
                     Buttons((keysitey * 18) + keysitex).ForeColor = (System.Drawing.Color.Black)
                     keysitey = keysitey + 1
@@ -986,7 +981,6 @@ Public Class form4
     Public Sub CheckColours()
         Try
             Dim iteration As Integer
-            Dim temp2 As Integer = max - min
 
             For iteration = 0 To (18 * 14) - 1
                 If showingmapadjustform And Buttons(iteration).BackColor.Equals(System.Drawing.Color.Yellow) Then Continue For

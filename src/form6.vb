@@ -232,8 +232,6 @@ Public Class form6
 
             Dim mouseposx, mouseposy As Integer
 
-            Dim xpos As Integer = dragsite Mod 18
-            Dim ypos As Integer = (dragsite / 18) - 0.49
             mouseposx = e.X.ToString
             mouseposy = e.Y.ToString
 
@@ -744,7 +742,6 @@ Public Class form6
                         Buttons(keysitey * 18 + keysitex).Text = (page2(keysitey * 18 + keysitex) * 2)
                     End If
 
-                    Dim diff As Integer = max - min
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(190, 215, 255)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
 
@@ -937,7 +934,6 @@ Public Class form6
 
     Public Sub CheckColours()
         Try
-            Dim diff As Integer = max - min
             Dim i As Integer
             For i = 0 To 251
                 If showingmapadjustform And Buttons(i).BackColor.Equals(Color.Yellow) Then Continue For

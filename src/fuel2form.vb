@@ -203,8 +203,6 @@ Public Class fuel2form
     ''' </summary>
     Sub moveover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If dragging Then
-            Dim x_pos As Integer = dragsite Mod 18
-            Dim y_pos As Integer = (dragsite / 18) - 0.49
             Dim x, y As Integer
             x = CInt(e.X.ToString)
             y = CInt(e.Y.ToString)
@@ -670,7 +668,6 @@ Public Class fuel2form
                         If (CDbl(Buttons(keysitey * 18 + keysitex).Text) > 255) Or (CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0) Then
                             Buttons(keysitey * 18 + keysitex).Text = page7(keysitey * 18 + keysitex)
                         End If
-                        Dim r As Integer = max - min
                         Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(152, 251, 152)
                         Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                         keysitey += 1
@@ -882,7 +879,6 @@ Public Class fuel2form
         Try
             Dim x As Integer
 
-            Dim r As Integer = max - min
             For x = 0 To 251
                 If showingmapadjustform And Buttons(x).BackColor.Equals(Color.Yellow) Then Continue For
                 Buttons(x).BackColor = Color.FromArgb(152, 251, 152)

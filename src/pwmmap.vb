@@ -203,8 +203,6 @@ Public Class pwmmap
         If dragging = True Then
             Dim x, xpos As Integer
             Dim ypos As Integer
-            Dim column As Integer = dragsite Mod 18
-            Dim row As Integer = CInt(dragsite / 18 - 0.49)
             xpos = CInt(e.X.ToString)
             ypos = CInt(e.Y.ToString)
             ' 40 is the cell width, so passing the right edge of the current end cell steps one
@@ -671,7 +669,6 @@ Public Class pwmmap
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 100 Or CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0 Then
                         Buttons(keysitey * 18 + keysitex).Text = FormatNumber(page4(keysitey * 18 + keysitex) / 2, 1)
                     End If
-                    Dim ctr As Integer = max - min
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(240, 215, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitey = keysitey + 1
@@ -836,8 +833,7 @@ Public Class pwmmap
     ''' </summary>
     Public Sub CheckColours()
         Try
-            Dim ctr, easyctr As Integer
-            ctr = max - min
+            Dim easyctr As Integer
             For easyctr = 0 To 251
                 If showingmapadjustform And Buttons(easyctr).BackColor.Equals(Color.Yellow) Then Continue For
                 Buttons(easyctr).BackColor = Color.FromArgb(240, 215, 150)

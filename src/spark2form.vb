@@ -233,9 +233,7 @@ Public Class spark2form
 
     Sub moveover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If dragging = True Then
-            Dim a, rem16, column, inc_rowctr, dec_rowctr, rowsbelowstart, rowsabovestart As Integer
-            rem16 = dragsite Mod 18
-            column = dragsite \ 18
+            Dim a, inc_rowctr, dec_rowctr, rowsbelowstart, rowsabovestart As Integer
             ' The mouse is captured by the cell where the button went down, so e.X and e.Y stay
             ' relative to that start cell. rowctr and colctr hold how far dragsite has moved from
             ' it, 42 px per column and 22 px per row.
@@ -774,7 +772,6 @@ Public Class spark2form
                                          CDbl(Buttons(keysitey * 18 + keysitex).Text) < 0) Then
                         Buttons(keysitey * 18 + keysitex).Text = page6(keysitey * 18 + keysitex)
                     End If
-                    Dim d As Integer = max - min
                     Buttons(keysitey * 18 + keysitex).BackColor = Color.FromArgb(255, 150, 150)
                     Buttons(keysitey * 18 + keysitex).ForeColor = Color.Black
                     keysitey = keysitey + 1
@@ -951,7 +948,6 @@ Public Class spark2form
     Sub CheckColours()
         Try
             Dim i As Integer
-            Dim d As Integer = max - min
             For i = 0 To 251
                 If showingmapadjustform And Me.Buttons(i).BackColor.Equals(Color.Yellow) Then Continue For
                 Me.Buttons(i).BackColor = Color.FromArgb(255, 150, 150)
