@@ -42,7 +42,7 @@ Public Class afrtargetmap
                 ' 56. Columns step 42 px from left 84, so cell (row, col) is drawn at (84 + 42 *
                 ' col, 342 - 22 * row).
                 .Width = 40 : .Height = 20 : .Top = 302 - i * 22 - lastwidthdata
-                .Left = 84 + y * 42 : .Tag = CType(x, Object) : .Text = "0" : .MaxLength = 3 : .TextAlign = HorizontalAlignment.Center : .TabIndex = x + 3
+                .Left = 84 + y * 42 : .Tag = x : .Text = "0" : .MaxLength = 3 : .TextAlign = HorizontalAlignment.Center : .TabIndex = x + 3
                 AddHandler .Click, AddressOf Me.X_Click
                 AddHandler .MouseDown, AddressOf pressdown
                 AddHandler .MouseMove, AddressOf moveover
@@ -184,8 +184,8 @@ Public Class afrtargetmap
         If dragging Then
             Dim site, xpos, ypos As Integer
 
-            xpos = CStr(e.X)
-            ypos = CStr(e.Y)
+            xpos = e.X
+            ypos = e.Y
 
             ' e.X and e.Y are relative to the cell where the button went down, because that cell
             ' keeps the mouse capture. rowctr and colctr grow by one cell pitch (42 by 22 px) per
@@ -339,14 +339,14 @@ Public Class afrtargetmap
                     If CDbl(Buttons(i).Text) + CDbl(val) < 20 Then
                         Buttons(i).Text += CDbl(val)
                     Else
-                        Buttons(i).Text = CDbl(19.9)
+                        Buttons(i).Text = 19.9
                     End If
 
                 ElseIf func = 2 Then
                     If CDbl(Buttons(i).Text) - CDbl(val) > 9.9 Then
                         Buttons(i).Text -= CDbl(val)
                     Else
-                        Buttons(i).Text = CDbl(10)
+                        Buttons(i).Text = 10
                     End If
                 End If
             End If
@@ -365,7 +365,7 @@ Public Class afrtargetmap
     Sub tracer()
         Try
             Dim Harvester1 As New MethodInvoker(AddressOf moveblob)
-            While (1)
+            While True
                 System.Threading.Thread.Sleep(35)
                 ' Controls may only be touched on the UI thread, so moveblob is marshalled with
                 ' Invoke. Any exception from moveblob ends this loop silently, including the one
@@ -490,7 +490,7 @@ Public Class afrtargetmap
         End If
         ' With trace on, the keyboard cursor follows the operating cell, so PageUp and PageDown
         ' edit the cell the engine is in.
-        If traceenable = True Then keysitey = CInt(loadbin) : keysitex = CInt(rpmbin)
+        If traceenable = True Then keysitey = loadbin : keysitex = rpmbin
         If prevkeysitey <> keysitey Or prevkeysitex <> keysitex Then entered = True
         prevkeysitey = keysitey : prevkeysitex = keysitex
         If Not Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue : Buttons(keysitey * 18 + keysitex).ForeColor = Color.White
@@ -530,7 +530,7 @@ Public Class afrtargetmap
 
     Private Sub catchkeys2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         'only accept numbers
-        If CStr(e.KeyChar) = "s" Or CStr(e.KeyChar) = "S" Then
+        If e.KeyChar = "s" Or e.KeyChar = "S" Then
             ' "s" or "S" saves the whole map, the same as Button1456.
             Button1_Click(Button1456, e)
             e.Handled = True
@@ -765,24 +765,24 @@ Public Class afrtargetmap
 
     Sub copyaxissitesin()
         'x axis
-        TextBox15.Text = CInt(page5(141) * 50)
-        TextBox16.Text = CInt(page5(142) * 50)
-        TextBox17.Text = CInt(page5(143) * 50)
-        TextBox18.Text = CInt(page5(144) * 50)
-        TextBox19.Text = CInt(page5(145) * 50)
-        TextBox20.Text = CInt(page5(146) * 50)
-        TextBox21.Text = CInt(page5(147) * 50)
-        TextBox22.Text = CInt(page5(148) * 50)
-        TextBox23.Text = CInt(page5(149) * 50)
-        TextBox24.Text = CInt(page5(150) * 50)
-        TextBox25.Text = CInt(page5(151) * 50)
-        TextBox26.Text = CInt(page5(152) * 50)
-        TextBox27.Text = CInt(page5(153) * 50)
-        TextBox28.Text = CInt(page5(154) * 50)
-        TextBox29.Text = CInt(page5(155) * 50)
-        TextBox30.Text = CInt(page5(156) * 50)
-        TextBox31.Text = CInt(page5(157) * 50)
-        TextBox32.Text = CInt(page5(158) * 50)
+        TextBox15.Text = page5(141) * 50
+        TextBox16.Text = page5(142) * 50
+        TextBox17.Text = page5(143) * 50
+        TextBox18.Text = page5(144) * 50
+        TextBox19.Text = page5(145) * 50
+        TextBox20.Text = page5(146) * 50
+        TextBox21.Text = page5(147) * 50
+        TextBox22.Text = page5(148) * 50
+        TextBox23.Text = page5(149) * 50
+        TextBox24.Text = page5(150) * 50
+        TextBox25.Text = page5(151) * 50
+        TextBox26.Text = page5(152) * 50
+        TextBox27.Text = page5(153) * 50
+        TextBox28.Text = page5(154) * 50
+        TextBox29.Text = page5(155) * 50
+        TextBox30.Text = page5(156) * 50
+        TextBox31.Text = page5(157) * 50
+        TextBox32.Text = page5(158) * 50
 
         'y axis
         If page5(71) = 0 Then
@@ -797,7 +797,7 @@ Public Class afrtargetmap
                             ' and TextBox14 at the bottom holds page5(2). Negative kPa is shown as
                             ' 0.
                             a = 0.41 * page5(16 - x) - 1.0165
-                            If a >= 0 Then c.Text = CInt(a) Else c.Text = CInt(0)
+                            If a >= 0 Then c.Text = a Else c.Text = 0
                         End If
                     Next x
                 Next c
@@ -811,7 +811,7 @@ Public Class afrtargetmap
                         If TypeOf c Is TextBox And c.Name = "TextBox" & CStr(x) Then
                             Dim a As Integer
                             a = 0.8201 * page5(16 - x) - 2.033
-                            If a >= 0 Then c.Text = CInt(a) Else c.Text = CInt(0)
+                            If a >= 0 Then c.Text = a Else c.Text = 0
                         End If
                     Next x
                 Next c
@@ -825,7 +825,7 @@ Public Class afrtargetmap
                         If TypeOf c Is TextBox And c.Name = "TextBox" & CStr(x) Then
                             Dim a As Integer
                             a = 1.2301 * page5(16 - x) - 3.0495
-                            If a >= 0 Then c.Text = CInt(a) Else c.Text = CInt(0)
+                            If a >= 0 Then c.Text = a Else c.Text = 0
                         End If
                     Next x
                 Next c

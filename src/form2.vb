@@ -204,8 +204,8 @@ Public Class Form2
     Public Sub moveover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If dragging = True Then
             Dim x, y As Integer
-            x = e.X.ToString
-            y = e.Y.ToString
+            x = e.X
+            y = e.Y
             Dim loop1 As Integer
             ' Pointer coordinates stay relative to the cell where the button went down, because
             ' that cell holds the mouse capture. rowctr and colctr add up the 42- and 22-pixel
@@ -519,7 +519,7 @@ Public Class Form2
     Private Sub catchkeys2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' KeyPreview is on, so the form sees every key before the cell. s or S saves; apart from
         ' digits and backspace, nothing reaches the cells.
-        If StrComp(e.KeyChar, "s") = 0 Or StrComp(e.KeyChar, "S") = 0 Then
+        If e.KeyChar = "s" Or e.KeyChar = "S" Then
             Button1_Click(Button1456, e)
             e.Handled = True
         ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
@@ -558,7 +558,7 @@ Public Class Form2
                     ' CDbl throw. Both cases end in the same message without sending anything.
                     changedsite(Module1.keysitey * 18 + Module1.keysitex) = True
                     For loop1 = 0 To 251
-                        If StrComp(Buttons(loop1).Text, "") = 0 Then
+                        If Buttons(loop1).Text = "" Then
                             Buttons(loop1).Text = Module1.page0(loop1)
                         End If
                         If CDbl(Buttons(loop1).Text) > max Then
@@ -830,7 +830,7 @@ Public Class Form2
                         ' inside Panel2.
                         If TypeOf ctl Is TextBox And ctl.Name = "TextBox" & loop1 Then
                             Dim mydouble As Integer = CInt((0.41 * Module1.page5(16 - loop1)) - 1.0165)
-                            If mydouble >= 0 Then ctl.Text = CInt(mydouble) Else ctl.Text = 0
+                            If mydouble >= 0 Then ctl.Text = mydouble Else ctl.Text = 0
                         End If
                     Next loop1
                 Next
@@ -841,7 +841,7 @@ Public Class Form2
                     For loop1 = 1 To 14
                         If TypeOf ctl Is TextBox And ctl.Name = "TextBox" & loop1 Then
                             Dim mydouble = CInt((0.8201 * Module1.page5(16 - loop1)) - 2.033)
-                            If mydouble >= 0 Then ctl.Text = CInt(mydouble) Else ctl.Text = 0
+                            If mydouble >= 0 Then ctl.Text = mydouble Else ctl.Text = 0
                         End If
                     Next loop1
                 Next
@@ -852,7 +852,7 @@ Public Class Form2
                     For loop1 = 1 To 14
                         If TypeOf ctl Is TextBox And ctl.Name = "TextBox" & loop1 Then
                             Dim mydouble = CInt((1.2301 * Module1.page5(16 - loop1)) - 3.0495)
-                            If mydouble >= 0 Then ctl.Text = CInt(mydouble) Else ctl.Text = 0
+                            If mydouble >= 0 Then ctl.Text = mydouble Else ctl.Text = 0
                         End If
                     Next loop1
                 Next

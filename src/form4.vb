@@ -235,8 +235,8 @@ Public Class form4
 
             ' The pressed cell captures the mouse during a drag, so e.X and e.Y are measured from
             ' the anchor cell's top-left corner even when the pointer is over other cells.
-            x = e.X.ToString
-            y = e.Y.ToString
+            x = e.X
+            y = e.Y
 
             Dim iteration As Integer
 

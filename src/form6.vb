@@ -232,8 +232,8 @@ Public Class form6
 
             Dim mouseposx, mouseposy As Integer
 
-            mouseposx = e.X.ToString
-            mouseposy = e.Y.ToString
+            mouseposx = e.X
+            mouseposy = e.Y
 
             Dim i As Integer
             ' e.X and e.Y stay relative to the cell where the button went down. rowctr and colctr
@@ -409,7 +409,7 @@ Public Class form6
             ' thread. The loop ends only when Invoke throws, for example once the form is gone,
             ' and the empty Catch swallows that.
             Dim MyMethod As New System.Windows.Forms.MethodInvoker(AddressOf moveblob)
-            While (1)
+            While True
                 ' 35 ms gives about 28 cursor updates per second.
                 System.Threading.Thread.Sleep(35)
                 Me.Invoke(MyMethod)
@@ -436,7 +436,7 @@ Public Class form6
         If rpmbin = 17 Then
             lineourpos = 817
         ElseIf (rpm / 50) < page5(141) Then
-            lineourpos = 103 - 0
+            lineourpos = 103
         Else
             ' Places the tick within the RPM bin by interpolating between axis sites stored in 50
             ' rpm units. Example: rpmbin 3, sites 60 and 70, rpm 3250 gives 65, so 103 + 126 + 42
@@ -571,7 +571,7 @@ Public Class form6
     End Sub
 
     Private Sub catchkeys2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
-        If CStr(e.KeyChar) = "s" Or CStr(e.KeyChar) = "S" Then
+        If e.KeyChar = "s" Or e.KeyChar = "S" Then
             Button1_Click(Button1456, e)
             e.Handled = True
         ElseIf Char.IsDigit(e.KeyChar) = False And e.KeyChar <> ControlChars.Back Then

@@ -204,8 +204,8 @@ Public Class fuel2form
     Sub moveover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If dragging Then
             Dim x, y As Integer
-            x = CInt(e.X.ToString)
-            y = CInt(e.Y.ToString)
+            x = e.X
+            y = e.Y
 
             ' Past the right edge of the 40 px corner cell, the selection gains or loses a column.
             ' Of each pair of loops, only the one whose row span is not negative runs, because a
@@ -365,7 +365,7 @@ Public Class fuel2form
     Sub tracer()
         Try
             Dim dImage As New System.Windows.Forms.MethodInvoker(AddressOf moveblob)
-            While 1
+            While True
                 Threading.Thread.Sleep(35)
                 Me.Invoke(dImage)
             End While
@@ -471,7 +471,7 @@ Public Class fuel2form
         End If
         ' entered is set only when the key cell changes, so focus moves once per change rather
         ' than on every 35 ms tick, while the form or one of its cells has focus.
-        If ((prevkeysitey = keysitey) = False) Or ((prevkeysitex = keysitex) = False) Then entered = True
+        If prevkeysitey <> keysitey Or prevkeysitex <> keysitex Then entered = True
         prevkeysitey = keysitey
         prevkeysitex = keysitex
         If Not Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then
@@ -512,7 +512,7 @@ Public Class fuel2form
     Private Sub catchkeys2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' KeyPreview lets the form see every key first. s saves, and anything other than a digit
         ' or backspace is discarded, so cells never receive a sign or decimal point.
-        If StrComp(e.KeyChar, "s") = 0 Or StrComp(e.KeyChar, "S") = 0 Then
+        If e.KeyChar = "s" Or e.KeyChar = "S" Then
             Button1_Click(Button1456, e)
             e.Handled = True
         ElseIf Not (Char.IsDigit(e.KeyChar) Or (e.KeyChar = ControlChars.Back)) Then
@@ -550,7 +550,7 @@ Public Class fuel2form
                     changedsite(keysitey * 18 + keysitex) = True
                     Dim x As Integer
                     For x = 0 To 251
-                        If StrComp(Buttons(x).Text, "") = 0 Then
+                        If Buttons(x).Text = "" Then
                             Buttons(x).Text = page7(x)
                         End If
                         If CDbl(Buttons(x).Text) > max Then
@@ -820,7 +820,7 @@ Public Class fuel2form
                             If py >= 0 Then
                                 Control.Text = py.ToString
                             Else
-                                Control.Text = (0).ToString
+                                Control.Text = "0"
                             End If
                         End If
                     Next
@@ -835,7 +835,7 @@ Public Class fuel2form
                             If py >= 0 Then
                                 Control.Text = py.ToString
                             Else
-                                Control.Text = (0).ToString
+                                Control.Text = "0"
                             End If
                         End If
                     Next
@@ -850,7 +850,7 @@ Public Class fuel2form
                             If py >= 0 Then
                                 Control.Text = py.ToString
                             Else
-                                Control.Text = (0).ToString
+                                Control.Text = "0"
                             End If
                         End If
                     Next

@@ -47,7 +47,7 @@ Public Class loadsites
                             If temp >= 0 Then
                                 con1.Text = CStr(temp)
                             Else
-                                con1.Text = CStr(0)
+                                con1.Text = "0"
                             End If
                         End If
                         id = id + 1
@@ -65,7 +65,7 @@ Public Class loadsites
                             If temp >= 0 Then
                                 con1.Text = CStr(temp)
                             Else
-                                con1.Text = CStr(0)
+                                con1.Text = "0"
                             End If
                         End If
                         id = id + 1
@@ -83,7 +83,7 @@ Public Class loadsites
                             If temp >= 0 Then
                                 con1.Text = CStr(temp)
                             Else
-                                con1.Text = CStr(0)
+                                con1.Text = "0"
                             End If
                         End If
                         id = id + 1

@@ -203,8 +203,8 @@ Public Class pwmmap
         If dragging = True Then
             Dim x, xpos As Integer
             Dim ypos As Integer
-            xpos = CInt(e.X.ToString)
-            ypos = CInt(e.Y.ToString)
+            xpos = e.X
+            ypos = e.Y
             ' 40 is the cell width, so passing the right edge of the current end cell steps one
             ' column right. The column test keeps the move inside the 18 columns.
             If xpos > 40 + rowctr And dragsite Mod 18 < 17 Then 'move right
@@ -339,14 +339,14 @@ Public Class pwmmap
                 If func = 0 Then
                     Buttons(x).Text = FormatNumber(val, 1)
                 ElseIf func = 1 Then
-                    If CDbl(Buttons(x).Text) + Convert.ToDouble(val) < 100.5 Then
-                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) + Convert.ToDouble(val), 1)
+                    If CDbl(Buttons(x).Text) + val < 100.5 Then
+                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) + val, 1)
                     Else
                         Buttons(x).Text = 100
                     End If
                 ElseIf func = 2 Then
-                    If CDbl(Buttons(x).Text) - Convert.ToDouble(val) >= 0 Then
-                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) - Convert.ToDouble(val), 1)
+                    If CDbl(Buttons(x).Text) - val >= 0 Then
+                        Buttons(x).Text = FormatNumber(CDbl(Buttons(x).Text) - val, 1)
                     Else
                         Buttons(x).Text = 0
                     End If
@@ -382,8 +382,8 @@ Public Class pwmmap
         Dim sub20, sub32 As Integer
         ' The 44 x 24 highlight sits 2 pixels outside the 40 x 20 cell. Example: rpmbin 3 gives x
         ' = 208 against a cell left of 210.
-        sub20 = CInt(82 + rpmbin * (42))
-        sub32 = CInt(340 - loadbin * (22))
+        sub20 = 82 + rpmbin * (42)
+        sub32 = 340 - loadbin * (22)
         Panel3.SetBounds(sub20, sub32, Panel3.Width, Panel3.Height)
         Panel4.SetBounds(sub20 - 80, 2, 44, 24)
         Panel5.SetBounds(2, sub32 - 52, 32, 24)
@@ -401,10 +401,10 @@ Public Class pwmmap
                 sub20 = CInt(103 + 42 * rpmbin + 42 * ((rpm / 50 - page5(141 + rpmbin)) / (page5(142 + rpmbin) - page5(141 + rpmbin))))
             End If
         End If
-        lines(1).SetBounds(sub20, CInt(337 - loadbin * (22)), 3, 5)
-        lines(3).SetBounds(sub20, CInt(362 - loadbin * (22)), 3, 5)
-        lines(6).SetBounds(sub20 + 1, CInt(335 - loadbin * (22)), 1, 7)
-        lines(4).SetBounds(sub20 + 1, CInt(362 - loadbin * (22)), 1, 7)
+        lines(1).SetBounds(sub20, 337 - loadbin * (22), 3, 5)
+        lines(3).SetBounds(sub20, 362 - loadbin * (22), 3, 5)
+        lines(6).SetBounds(sub20 + 1, 335 - loadbin * (22), 1, 7)
+        lines(4).SetBounds(sub20 + 1, 362 - loadbin * (22), 1, 7)
         ' A non-zero page5(71) means the load axis is throttle position, compared raw. Otherwise
         ' page5(29) picks the MAP scaling, raw * k - c in kPa, and any value other than 0 or 1
         ' takes the 3 bar factors. Below the first load site the mark is pinned to row 0 (350);
@@ -443,10 +443,10 @@ Public Class pwmmap
                 sub32 = CInt(350 - (22 * loadbin) - (22) * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / ((1.2301 * page5(3 + loadbin)) - 3.0495 - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
             End If
         End If
-        lines(0).SetBounds(CInt(79 + rpmbin * (42)), sub32, 5, 3)
-        lines(2).SetBounds(CInt(124 + rpmbin * (42)), sub32, 5, 3)
-        lines(7).SetBounds(CInt(77 + rpmbin * (42)), sub32 + 1, 7, 1)
-        lines(5).SetBounds(CInt(124 + rpmbin * (42)), sub32 + 1, 7, 1)
+        lines(0).SetBounds(79 + rpmbin * (42), sub32, 5, 3)
+        lines(2).SetBounds(124 + rpmbin * (42), sub32, 5, 3)
+        lines(7).SetBounds(77 + rpmbin * (42), sub32 + 1, 7, 1)
+        lines(5).SetBounds(124 + rpmbin * (42), sub32 + 1, 7, 1)
         ' In a power run, visited cells stay dark and leave a trail until the box is cleared.
         ' Yellow cells are never repainted here, so a drag selection survives the 35 ms refresh.
         If powerenable = False Then 'if not in power run
@@ -459,14 +459,14 @@ Public Class pwmmap
                 Buttons(prevkeysitey * 18 + prevkeysitex).BackColor = Color.FromArgb(140, 115, 50)
                 Buttons(prevkeysitey * 18 + prevkeysitex).ForeColor = Color.Black
             End If
-            If Buttons(CInt(loadbin * 18 + rpmbin)).BackColor.Equals(Color.Yellow) = False Then
-                Buttons(CInt(loadbin * 18 + rpmbin)).BackColor = Color.FromArgb(140, 115, 50)
+            If Buttons(loadbin * 18 + rpmbin).BackColor.Equals(Color.Yellow) = False Then
+                Buttons(loadbin * 18 + rpmbin).BackColor = Color.FromArgb(140, 115, 50)
             End If
         End If
         ' With tracing on, the edit cursor follows the ECU's bins.
         If traceenable = True Then 'follow traced values
-            keysitey = CInt(loadbin)
-            keysitex = CInt(rpmbin)
+            keysitey = loadbin
+            keysitex = rpmbin
         End If
 
         ' entered asks for the cursor cell to take focus and select its text. This is done only

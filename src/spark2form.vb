@@ -237,9 +237,9 @@ Public Class spark2form
             ' The mouse is captured by the cell where the button went down, so e.X and e.Y stay
             ' relative to that start cell. rowctr and colctr hold how far dragsite has moved from
             ' it, 42 px per column and 22 px per row.
-            a = CInt(e.X.ToString)
+            a = e.X
 
-            Dim b As Integer = CInt(e.Y.ToString)
+            Dim b As Integer = e.Y
 
             ' This fires once the pointer passes the right edge of dragsite, a 40 px cell shifted
             ' by rowctr. Each move event steps at most one cell per axis, so a fast drag catches
@@ -462,7 +462,7 @@ Public Class spark2form
         Dim moveblobin As System.Windows.Forms.MethodInvoker
         Try
             moveblobin = New MethodInvoker(AddressOf Me.moveblob)
-            While 1
+            While True
                 ' 35 ms limits the marker to about 28 moves a second.
                 Thread.Sleep(35)
                 ' Invoke blocks until moveblob has run on the UI thread. Any exception it throws
@@ -499,9 +499,8 @@ Public Class spark2form
         lines(4).SetBounds(value + 1, 362 - (loadbin * 22), 1, 7)
 
 
-        ' A numeric compared with Nothing is compared with 0, so this is the TPS axis. It is the
-        ' same test as page5(71) = 0 in copyaxissitesin, reversed.
-        If page5(71) <> Nothing Then
+        ' This is the TPS axis, the same test as page5(71) = 0 in copyaxissitesin, reversed.
+        If page5(71) <> 0 Then
             If tps < page5(2) Then
                 value = 350
             ElseIf tps > page5(15) Or loadbin = 13 Then
@@ -567,11 +566,11 @@ Public Class spark2form
         End If
         ' With trace on, the engine cell replaces keysite every 35 ms, overriding arrow key moves.
         If traceenable Then
-            keysitey = CInt(loadbin)
-            keysitex = CInt(rpmbin)
+            keysitey = loadbin
+            keysitex = rpmbin
         End If
         ' Focus moves only once per change of cell, not on every tick.
-        If Not (prevkeysitey = keysitey) Or Not (prevkeysitex = keysitex) Then entered = True
+        If prevkeysitey <> keysitey Or prevkeysitex <> keysitex Then entered = True
         prevkeysitey = keysitey
         prevkeysitex = keysitex
         If Me.Buttons((keysitey * 18) + keysitex).BackColor.Equals(System.Drawing.Color.Yellow) = False Then
@@ -652,7 +651,7 @@ Public Class spark2form
                 Dim i As Integer
                 max = 0
                 min = 255
-                changedsite(keysitey * 18 + keysitex) = 1
+                changedsite(keysitey * 18 + keysitex) = True
                 For i = 0 To 251
                     If (Buttons(i).Text = "") Then Buttons(i).Text = page6(i)
                     If CDbl(Buttons(i).Text) > max Then
@@ -680,7 +679,7 @@ Public Class spark2form
             Try
                 If CDbl(Buttons(keysitey * 18 + keysitex).Text) < 49 Then
                     Buttons(keysitey * 18 + keysitex).Text = CDbl(Buttons(keysitey * 18 + keysitex).Text) + 1
-                    changedsite(keysitey * 18 + keysitex) = 1
+                    changedsite(keysitey * 18 + keysitex) = True
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) > max Then max = CInt(Buttons(keysitey * 18 + keysitex).Text)
                     ' writtencheck is False while a gosend thread runs. Presses in that time still
                     ' change the cell but start no new send; they set resend, and gosend sends
@@ -701,7 +700,7 @@ Public Class spark2form
             Try
                 If CDbl(Buttons(keysitey * 18 + keysitex).Text) > 0 Then
                     Buttons(keysitey * 18 + keysitex).Text = CDbl(Buttons(keysitey * 18 + keysitex).Text) - 1
-                    changedsite(keysitey * 18 + keysitex) = 1
+                    changedsite(keysitey * 18 + keysitex) = True
                     If CDbl(Buttons(keysitey * 18 + keysitex).Text) < min Then min = CInt(Buttons(keysitey * 18 + keysitex).Text)
                     If writtencheck = True Then
                         writtencheck = False
@@ -857,24 +856,24 @@ Public Class spark2form
 
     Sub copyaxissitesin()
         ' The rpm bins are stored divided by 50; a stored 30 shows as 1500.
-        TextBox15.Text = CStr(CInt(page5(141)) * 50)
-        TextBox16.Text = CStr(CInt(page5(142)) * 50)
-        TextBox17.Text = CStr(CInt(page5(143)) * 50)
-        TextBox18.Text = CStr(CInt(page5(144)) * 50)
-        TextBox19.Text = CStr(CInt(page5(145)) * 50)
-        TextBox20.Text = CStr(CInt(page5(146)) * 50)
-        TextBox21.Text = CStr(CInt(page5(147)) * 50)
-        TextBox22.Text = CStr(CInt(page5(148)) * 50)
-        TextBox23.Text = CStr(CInt(page5(149)) * 50)
-        TextBox24.Text = CStr(CInt(page5(150)) * 50)
-        TextBox25.Text = CStr(CInt(page5(151)) * 50)
-        TextBox26.Text = CStr(CInt(page5(152)) * 50)
-        TextBox27.Text = CStr(CInt(page5(153)) * 50)
-        TextBox28.Text = CStr(CInt(page5(154)) * 50)
-        TextBox29.Text = CStr(CInt(page5(155)) * 50)
-        TextBox30.Text = CStr(CInt(page5(156)) * 50)
-        TextBox31.Text = CStr(CInt(page5(157)) * 50)
-        TextBox32.Text = CStr(CInt(page5(158)) * 50)
+        TextBox15.Text = CStr(page5(141) * 50)
+        TextBox16.Text = CStr(page5(142) * 50)
+        TextBox17.Text = CStr(page5(143) * 50)
+        TextBox18.Text = CStr(page5(144) * 50)
+        TextBox19.Text = CStr(page5(145) * 50)
+        TextBox20.Text = CStr(page5(146) * 50)
+        TextBox21.Text = CStr(page5(147) * 50)
+        TextBox22.Text = CStr(page5(148) * 50)
+        TextBox23.Text = CStr(page5(149) * 50)
+        TextBox24.Text = CStr(page5(150) * 50)
+        TextBox25.Text = CStr(page5(151) * 50)
+        TextBox26.Text = CStr(page5(152) * 50)
+        TextBox27.Text = CStr(page5(153) * 50)
+        TextBox28.Text = CStr(page5(154) * 50)
+        TextBox29.Text = CStr(page5(155) * 50)
+        TextBox30.Text = CStr(page5(156) * 50)
+        TextBox31.Text = CStr(page5(157) * 50)
+        TextBox32.Text = CStr(page5(158) * 50)
         Dim ctrl As System.Windows.Forms.Control
         Dim i, v As Integer
 
@@ -887,11 +886,11 @@ Public Class spark2form
                         If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & CStr(i) Then
                             ' Example: a raw bin of 100 gives 41 - 1.0165 = 39.98, shown as 40. A
                             ' raw 1 gives -0.6 and is shown as 0.
-                            v = CInt(0.41 * CInt(page5(16 - i)) - 1.0165)
+                            v = CInt(0.41 * page5(16 - i) - 1.0165)
                             If v >= 0 Then
                                 ctrl.Text = CStr(v)
                             Else
-                                ctrl.Text = CStr(0)
+                                ctrl.Text = "0"
                             End If
                         End If
                     Next i
@@ -901,11 +900,11 @@ Public Class spark2form
                 For Each ctrl In Panel2.Controls
                     For i = 1 To 14
                         If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & CStr(i) Then
-                            v = CInt(0.8201 * CInt(page5(16 - i)) - 2.033)
+                            v = CInt(0.8201 * page5(16 - i) - 2.033)
                             If v >= 0 Then
                                 ctrl.Text = CStr(v)
                             Else
-                                ctrl.Text = CStr(0)
+                                ctrl.Text = "0"
                             End If
                         End If
                     Next i
@@ -915,11 +914,11 @@ Public Class spark2form
                 For Each ctrl In Panel2.Controls
                     For i = 1 To 14
                         If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & CStr(i) Then
-                            v = CInt(1.2301 * CInt(page5(16 - i)) - 3.0495)
+                            v = CInt(1.2301 * page5(16 - i) - 3.0495)
                             If v >= 0 Then
                                 ctrl.Text = CStr(v)
                             Else
-                                ctrl.Text = CStr(0)
+                                ctrl.Text = "0"
                             End If
                         End If
                     Next i
