@@ -81,10 +81,10 @@ Public Class cranksensorsetup
                 angle.Value = Math.Min(page5(0) * 256 + page5(1), angle.Maximum)
             End If
             If renixmode = True Then
-                ' This reduces to -angle, so a correction of +3 turns the picture to -3.
-                RImage1.Rotation = 20 - angle.Value - 20
+                ' A correction of +3 turns the picture to -3.
+                RImage1.Rotation = -angle.Value
             ElseIf numcyls(5) = "M" And numcyls(6) = "X" And numcyls(7) = "5" And numcyls(8) = "-" And numcyls(9) = "A" Then
-                RImage1.Rotation = 10 - angle.Value - 10
+                RImage1.Rotation = -angle.Value
             Else
                 RImage1.Rotation = angle.Value
             End If
@@ -120,9 +120,9 @@ Public Class cranksensorsetup
 
     Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles angle.ValueChanged
         If numcyls(5) = "M" And numcyls(6) = "X" And numcyls(7) = "5" And numcyls(8) = "-" And numcyls(9) = "A" Then
-            RImage1.Rotation = 10 - angle.Value - 10
+            RImage1.Rotation = -angle.Value
         ElseIf renixmode = True Then
-            RImage1.Rotation = 20 - angle.Value - 20
+            RImage1.Rotation = -angle.Value
         Else
             ' The designer range is -1..360, so these two steps wrap 360 to 0 and -1 to 359.
             ' Setting Value raises this handler again, which then sets the rotation. The offset
