@@ -314,10 +314,8 @@ Public Class LineGraph
                 PlotGraph(n, objGraphics, lastx, lasty, Single.Parse(XAxis(n + 1).ToString), Single.Parse(YAxis(m + 1).ToString))
                 lastx = Single.Parse(XAxis(n + 1).ToString)
                 lasty = Single.Parse(YAxis(m + 1).ToString)
-                ' Only the increment has an effect here, because the Min result is discarded. n
-                ' and m each go up by exactly one per pass.
-                System.Math.Min(System.Threading.Interlocked.Increment(n), n - 1)
-                System.Math.Min(System.Threading.Interlocked.Increment(m), m - 1)
+                n += 1
+                m += 1
             Loop
         End If
 
@@ -600,8 +598,8 @@ Public Class LineGraph2
                 PlotGraph(n, objGraphics, lastx, lasty, Single.Parse(XAxis(n + 1).ToString), Single.Parse(YAxis(m + 1).ToString))
                 lastx = Single.Parse(XAxis(n + 1).ToString)
                 lasty = Single.Parse(YAxis(m + 1).ToString)
-                System.Math.Min(System.Threading.Interlocked.Increment(n), n - 1)
-                System.Math.Min(System.Threading.Interlocked.Increment(m), m - 1)
+                n += 1
+                m += 1
             Loop
         End If
 
@@ -884,8 +882,8 @@ Public Class LineGraph3
                 PlotGraph(n, objGraphics, lastx, lasty, Single.Parse(XAxis(n + 1).ToString), Single.Parse(YAxis(m + 1).ToString))
                 lastx = Single.Parse(XAxis(n + 1).ToString)
                 lasty = Single.Parse(YAxis(m + 1).ToString)
-                System.Math.Min(System.Threading.Interlocked.Increment(n), n - 1)
-                System.Math.Min(System.Threading.Interlocked.Increment(m), m - 1)
+                n += 1
+                m += 1
             Loop
         End If
 
@@ -1168,8 +1166,8 @@ Public Class LineGraph4
                 PlotGraph(n, objGraphics, lastx, lasty, Single.Parse(XAxis(n + 1).ToString), Single.Parse(YAxis(m + 1).ToString))
                 lastx = Single.Parse(XAxis(n + 1).ToString)
                 lasty = Single.Parse(YAxis(m + 1).ToString)
-                System.Math.Min(System.Threading.Interlocked.Increment(n), n - 1)
-                System.Math.Min(System.Threading.Interlocked.Increment(m), m - 1)
+                n += 1
+                m += 1
             Loop
         End If
 
