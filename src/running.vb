@@ -13,8 +13,8 @@ Public Class running
     ''' <summary>
     ''' The centres match the middle of the 300 px and 200 px picture boxes that hands rotate about.
     ''' </summary>
-    Dim center = New PointF(150, 150)
-    Dim center2 = New PointF(100, 100)
+    Dim center As New PointF(150, 150)
+    Dim center2 As New PointF(100, 100)
     ''' <summary>
     ''' The executable's folder. The dial images are loaded from it when the form is built, so a
     ''' missing file stops construction.
@@ -35,22 +35,22 @@ Public Class running
 
         ' The hand is 6 px wide, with its tip at (150,30), 120 px above the centre, and a tail 30
         ' px below. The last point repeats the first to close the outline.
-        clockpoints(0) = New System.Drawing.Point(Int(147), Int(150 + (30)))
-        clockpoints(1) = New System.Drawing.Point(Int(147), Int(150))
-        clockpoints(2) = New System.Drawing.Point(Int(150), Int(30))
-        clockpoints(3) = New System.Drawing.Point(Int(153), Int(150))
-        clockpoints(4) = New System.Drawing.Point(Int(153), Int(150 + (30)))
-        clockpoints(5) = New System.Drawing.Point(Int(147), Int(150 + (30)))
+        clockpoints(0) = New System.Drawing.Point(147, 150 + 30)
+        clockpoints(1) = New System.Drawing.Point(147, 150)
+        clockpoints(2) = New System.Drawing.Point(150, 30)
+        clockpoints(3) = New System.Drawing.Point(153, 150)
+        clockpoints(4) = New System.Drawing.Point(153, 150 + 30)
+        clockpoints(5) = New System.Drawing.Point(147, 150 + 30)
 
         Dim revspoints(5) As System.Drawing.Point
 
         ' The same shape for the 200 px dials: the tip is 70 px above the centre (100,100).
-        revspoints(0) = New System.Drawing.Point(Int(97), Int(100 + (30)))
-        revspoints(1) = New System.Drawing.Point(Int(97), Int(100))
-        revspoints(2) = New System.Drawing.Point(Int(100), Int(30))
-        revspoints(3) = New System.Drawing.Point(Int(103), Int(100))
-        revspoints(4) = New System.Drawing.Point(Int(103), Int(100 + (30)))
-        revspoints(5) = New System.Drawing.Point(Int(97), Int(100 + (30)))
+        revspoints(0) = New System.Drawing.Point(97, 100 + 30)
+        revspoints(1) = New System.Drawing.Point(97, 100)
+        revspoints(2) = New System.Drawing.Point(100, 30)
+        revspoints(3) = New System.Drawing.Point(103, 100)
+        revspoints(4) = New System.Drawing.Point(103, 100 + 30)
+        revspoints(5) = New System.Drawing.Point(97, 100 + 30)
 
         Dim telltalepoints(3) As System.Drawing.Point
 
@@ -63,21 +63,21 @@ Public Class running
 
         Dim clock2points(5) As System.Drawing.Point
 
-        clock2points(0) = New System.Drawing.Point(Int(97), Int(100 + (30)))
-        clock2points(1) = New System.Drawing.Point(Int(97), Int(100))
-        clock2points(2) = New System.Drawing.Point(Int(100), Int(30))
-        clock2points(3) = New System.Drawing.Point(Int(103), Int(100))
-        clock2points(4) = New System.Drawing.Point(Int(103), Int(100 + (30)))
-        clock2points(5) = New System.Drawing.Point(Int(97), Int(100 + (30)))
+        clock2points(0) = New System.Drawing.Point(97, 100 + 30)
+        clock2points(1) = New System.Drawing.Point(97, 100)
+        clock2points(2) = New System.Drawing.Point(100, 30)
+        clock2points(3) = New System.Drawing.Point(103, 100)
+        clock2points(4) = New System.Drawing.Point(103, 100 + 30)
+        clock2points(5) = New System.Drawing.Point(97, 100 + 30)
 
         Dim fuelpoints(5) As System.Drawing.Point
 
-        fuelpoints(0) = New System.Drawing.Point(Int(97), Int(100 + (30)))
-        fuelpoints(1) = New System.Drawing.Point(Int(97), Int(100))
-        fuelpoints(2) = New System.Drawing.Point(Int(100), Int(30))
-        fuelpoints(3) = New System.Drawing.Point(Int(103), Int(100))
-        fuelpoints(4) = New System.Drawing.Point(Int(103), Int(100 + (30)))
-        fuelpoints(5) = New System.Drawing.Point(Int(97), Int(100 + (30)))
+        fuelpoints(0) = New System.Drawing.Point(97, 100 + 30)
+        fuelpoints(1) = New System.Drawing.Point(97, 100)
+        fuelpoints(2) = New System.Drawing.Point(100, 30)
+        fuelpoints(3) = New System.Drawing.Point(103, 100)
+        fuelpoints(4) = New System.Drawing.Point(103, 100 + 30)
+        fuelpoints(5) = New System.Drawing.Point(97, 100 + 30)
 
         handSecond.Path.AddLines(clockpoints)
         handSecond.filled = True
