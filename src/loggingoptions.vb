@@ -200,12 +200,9 @@ Public Class loggingoptions
         End If
 
         Dim file As System.IO.StreamWriter
-        ' Mid and InStrRev are 1-based, so this keeps everything up to and including the last
-        ' separator. For example, "C:\App\tuner.exe" gives "C:\App\".
-        Dim APP_PATH As String = Mid(Application.ExecutablePath, 1, InStrRev(Application.ExecutablePath, IO.Path.DirectorySeparatorChar))
         ' Constructing the StreamWriter from a path replaces any existing file, so each save
         ' rewrites every setting.
-        file = New System.IO.StreamWriter(APP_PATH + "/logsettings.cfg")
+        file = New System.IO.StreamWriter(path + "/logsettings.cfg")
 
         ' File layout is a header line, then lograte, then one 0 or 1 line per reading. A width of
         ' 0 in "{0,0}" adds no padding.
