@@ -45,7 +45,6 @@ Partial Public Class excel
         Try
             With OpenFileDialog1
                 .InitialDirectory = "logs"
-                .InitialDirectory = "logs"
                 .RestoreDirectory = True
                 .Filter = "Dralatec log files (*.log)|*.log|All files|*.*"
 
@@ -318,7 +317,6 @@ Partial Public Class excel
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
             With SaveFileDialog1
-                .InitialDirectory = "logs"
                 .InitialDirectory = "logs"
                 .RestoreDirectory = True
                 ' The default name carries the current time as day, month, year, hour, minute and
