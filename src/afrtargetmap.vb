@@ -504,7 +504,7 @@ Public Class afrtargetmap
         End If
     End Sub
 
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub afrtargetmap_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
 
@@ -532,7 +532,7 @@ Public Class afrtargetmap
         'only accept numbers
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
             ' "s" or "S" saves the whole map, the same as Button1456.
-            Button1_Click(Button1456, e)
+            Button1456_Click(Button1456, e)
             e.Handled = True
         Else
 
@@ -719,7 +719,7 @@ Public Class afrtargetmap
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Try
             'loop to find out if field is good before burning
             For i = 0 To 251
@@ -869,7 +869,7 @@ Public Class afrtargetmap
         entered = True
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If showingafr3d = False Then
             afr3dform = New targetafr3d
             afr3dform.MdiParent = Me.MdiParent
@@ -881,11 +881,11 @@ Public Class afrtargetmap
         Buttons(keysitey * 18 + keysitex).Focus()
     End Sub
 
-    Private Sub closed3dfuel1() Handles afr3dform.closedform
+    Private Sub closed3dafr() Handles afr3dform.closedform
         showingafr3d = False
     End Sub
 
-    Private Sub kp3dfuel1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles afr3dform.keypressed
+    Private Sub kp3dafr(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles afr3dform.keypressed
         catchkeys(sender, e)
     End Sub
 

@@ -118,7 +118,7 @@ Public Class cranksensorsetup
         End If
     End Sub
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles angle.ValueChanged
+    Private Sub angle_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles angle.ValueChanged
         If numcyls(5) = "M" And numcyls(6) = "X" And numcyls(7) = "5" And numcyls(8) = "-" And numcyls(9) = "A" Then
             RImage1.Rotation = -angle.Value
         ElseIf renixmode = True Then
@@ -166,7 +166,7 @@ Public Class cranksensorsetup
         If shown IsNot Nothing Then shown.Dispose()
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If CheckBox1.Checked = True Then
             page5(30) = 1
         Else

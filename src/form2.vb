@@ -492,7 +492,7 @@ Public Class Form2
         End If
 
     End Sub
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub Form2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
     Sub X_Click(ByVal Sender As Object, ByVal E As System.EventArgs)
@@ -520,7 +520,7 @@ Public Class Form2
         ' KeyPreview is on, so the form sees every key before the cell. s or S saves; apart from
         ' digits and backspace, nothing reaches the cells.
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
-            Button1_Click(Button1456, e)
+            Button1456_Click(Button1456, e)
             e.Handled = True
         ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
             e.Handled = True
@@ -713,10 +713,9 @@ Public Class Form2
         End If
     End Sub
     ''' <summary>
-    ''' Handles Button1456, the save button, and is also called for the s key. Button1 is the 3D
-    ''' view button, handled by Button1_Click_1.
+    ''' The save button, also called for the s key.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Try
             For loop1 = 0 To 251
                 If CDbl(Buttons(loop1).Text) > 255 Or CDbl(Buttons(loop1).Text) < 0 Then
@@ -923,7 +922,7 @@ Public Class Form2
             Buttons(Module1.keysitey * 18 + Module1.keysitex).Focus()
         End If
     End Sub
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If showingfuel13d = False Then
             fuel13dform = New Fuel13d
             fuel13dform.MdiParent = Me.MdiParent

@@ -570,7 +570,7 @@ Public Class form4
 
     End Sub
 
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub form4_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
 
@@ -612,7 +612,7 @@ Public Class form4
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
 
             ' The "s" key runs the same save path as the button.
-            Button1_Click(Button1456, e)
+            Button1456_Click(Button1456, e)
             e.Handled = True
 
         ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
@@ -826,7 +826,7 @@ Public Class form4
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Try
             Dim iteration As Integer = 0
             For iteration = 0 To (18 * 14) - 1
@@ -1007,7 +1007,7 @@ Public Class form4
         entered = True
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If Not showingspark13d Then
             spark13dform = New spark13d
             spark13dform.MdiParent = Me.MdiParent
@@ -1018,11 +1018,11 @@ Public Class form4
         Buttons((keysitey * 18) + keysitex).Focus()
     End Sub
 
-    Private Sub closed3dfuel1() Handles spark13dform.closedform
+    Private Sub closed3dspark1() Handles spark13dform.closedform
         showingspark13d = False
     End Sub
 
-    Private Sub kp3dfuel1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles spark13dform.keypressed
+    Private Sub kp3dspark1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles spark13dform.keypressed
         ' Keys pressed in the 3D view are forwarded here, so cursor moves and edits work from that
         ' window.
         Call catchkeys(sender, e)

@@ -541,7 +541,7 @@ Public Class form6
 
     End Sub
 
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub form6_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
 
@@ -572,7 +572,7 @@ Public Class form6
 
     Private Sub catchkeys2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
-            Button1_Click(Button1456, e)
+            Button1456_Click(Button1456, e)
             e.Handled = True
         ElseIf Char.IsDigit(e.KeyChar) = False And e.KeyChar <> ControlChars.Back Then
             e.Handled = True
@@ -789,7 +789,7 @@ Public Class form6
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Try
             Dim i As Integer
             For i = 0 To 251
@@ -962,7 +962,7 @@ Public Class form6
         entered = True
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If showingspark13d = False Then
             injtiming3dform = New injtiming3d
             injtiming3dform.MdiParent = Me.MdiParent
@@ -974,11 +974,11 @@ Public Class form6
         Buttons(keysitey * 18 + keysitex).Focus()
     End Sub
 
-    Private Sub closed3dfuel1() Handles injtiming3dform.closedform
+    Private Sub closed3dinjtiming() Handles injtiming3dform.closedform
         showingspark13d = False
     End Sub
 
-    Private Sub kp3dfuel1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles injtiming3dform.keypressed
+    Private Sub kp3dinjtiming(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles injtiming3dform.keypressed
         ' Keys pressed in the 3D view edit this map as if pressed here.
         catchkeys(sender, e)
     End Sub

@@ -484,7 +484,7 @@ Public Class fuel2form
             entered = False
         End If
     End Sub
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub fuel2form_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
     Sub X_Click(ByVal Sender As Object, ByVal E As EventArgs)
@@ -513,7 +513,7 @@ Public Class fuel2form
         ' KeyPreview lets the form see every key first. s saves, and anything other than a digit
         ' or backspace is discarded, so cells never receive a sign or decimal point.
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
-            Button1_Click(Button1456, e)
+            Button1456_Click(Button1456, e)
             e.Handled = True
         ElseIf Not (Char.IsDigit(e.KeyChar) Or (e.KeyChar = ControlChars.Back)) Then
             e.Handled = True
@@ -705,7 +705,7 @@ Public Class fuel2form
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Try
             Dim x As Integer
             For x = 0 To 251
@@ -936,7 +936,7 @@ Public Class fuel2form
             Buttons(keysitey * 18 + keysitex).Focus()
         End If
     End Sub
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If Not showingfuel23d Then
             fuel23dform = New Fuel23d
             fuel23dform.MdiParent = Me.MdiParent
@@ -947,10 +947,10 @@ Public Class fuel2form
         End If
         Buttons(keysitey * 18 + keysitex).Focus()
     End Sub
-    Private Sub closed3dfuel1() Handles fuel23dform.closedform
+    Private Sub closed3dfuel2() Handles fuel23dform.closedform
         showingfuel23d = False
     End Sub
-    Private Sub kp3dfuel1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles fuel23dform.keypressed
+    Private Sub kp3dfuel2(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles fuel23dform.keypressed
         ' Keys pressed in the 3D window are handled as if they were pressed here.
         catchkeys(sender, e)
     End Sub

@@ -487,7 +487,7 @@ Public Class pwmmap
         End If
     End Sub
 
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub pwmmap_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
 
@@ -525,7 +525,7 @@ Public Class pwmmap
     ''' </summary>
     Private Sub catchkeys2(ByVal sender As System.Object, ByVal e As KeyPressEventArgs) Handles MyBase.KeyPress
         If e.KeyChar = "s" Or e.KeyChar = "S" Then
-            Button1_Click(Button1456, e)
+            Button1456_Click(Button1456, e)
             e.Handled = True
         ElseIf Not (Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back) Then
             e.Handled = True
@@ -710,7 +710,7 @@ Public Class pwmmap
     ''' 100 % in half steps), then raises Burn. A failed check leaves the offending cell showing its
     ''' stored value.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Try
             For x = 0 To 251
                 If CDbl(Buttons(x).Text) > 100 Or CDbl(Buttons(x).Text) < 0 Then
@@ -857,10 +857,10 @@ Public Class pwmmap
     End Sub
 
     ''' <summary>
-    ''' Only one 3D window exists at a time; closed3dfuel1 clears the flag so the next click makes a
+    ''' Only one 3D window exists at a time; closed3dpwm clears the flag so the next click makes a
     ''' new one.
     ''' </summary>
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If showingpwmmap3d = False Then
             pwmmap3dform = New pwmmap3d
             pwmmap3dform.MdiParent = Me.MdiParent
@@ -873,14 +873,14 @@ Public Class pwmmap
         Buttons(keysitey * 18 + keysitex).Focus()
     End Sub
 
-    Private Sub closed3dfuel1() Handles pwmmap3dform.closedform
+    Private Sub closed3dpwm() Handles pwmmap3dform.closedform
         showingpwmmap3d = False
     End Sub
 
     ''' <summary>
     ''' Keys pressed in the 3D window act on this table as if pressed here.
     ''' </summary>
-    Private Sub kp3dfuel1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles pwmmap3dform.keypressed
+    Private Sub kp3dpwm(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles pwmmap3dform.keypressed
         catchkeys(sender, e)
     End Sub
 

@@ -584,7 +584,7 @@ Public Class spark2form
         End If
     End Sub
 
-    Private Sub Form1_enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
+    Private Sub spark2form_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Enter
         entered = True
     End Sub
 
@@ -615,7 +615,7 @@ Public Class spark2form
         ' values are non-negative integers. The s key saves.
         If Char.IsDigit(e.KeyChar) = False And e.KeyChar <> ControlChars.Back Then
             If (e.KeyChar) = "s" Or (e.KeyChar) = "S" Then
-                Button1_Click(Button1456, e)
+                Button1456_Click(Button1456, e)
                 e.Handled = True
             Else
                 e.Handled = True
@@ -811,7 +811,7 @@ Public Class spark2form
     ''' <summary>
     ''' This runs from the button and from the s key.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
+    Private Sub Button1456_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1456.Click
         Dim i As Integer
 
         Try
@@ -969,7 +969,7 @@ Public Class spark2form
         entered = True
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If Not showingspark23d Then
             spark23dform = New spark23d
             spark23dform.MdiParent = MdiParent
@@ -984,14 +984,14 @@ Public Class spark2form
     ''' <summary>
     ''' The flag is reset so that View 3D makes a new window instead of raising a closed one.
     ''' </summary>
-    Private Sub closed3dfuel1() Handles spark23dform.closedform
+    Private Sub closed3dspark2() Handles spark23dform.closedform
         showingspark23d = False
     End Sub
 
     ''' <summary>
     ''' Keys pressed in the 3D window act as if pressed here.
     ''' </summary>
-    Private Sub kp3dfuel1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles spark23dform.keypressed
+    Private Sub kp3dspark2(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles spark23dform.keypressed
         catchkeys(sender, e)
     End Sub
 
