@@ -33,7 +33,7 @@ Public Class form6
     Dim min As Integer = 255
     Dim max As Integer = 0
     Dim changedsite(252) As Boolean
-    Dim showingspark13d As Boolean = False
+    Dim showinginjtiming3d As Boolean = False
     Dim dragging As Boolean = False
     Dim dragged As Boolean = False
     Dim dragsite As Integer
@@ -200,9 +200,9 @@ Public Class form6
 
         ' Child windows are closed before ClosedForm is raised, so none outlive this form. Dispose
         ' calls this.
-        If showingspark13d = True Then
+        If showinginjtiming3d = True Then
             injtiming3dform.Close()
-            showingspark13d = False
+            showinginjtiming3d = False
         End If
         If showingmapadjustform = True Then
             mapadjustform.Close()
@@ -394,7 +394,7 @@ Public Class form6
 
         senddataout()
         RaiseEvent Write()
-        If showingspark13d = True Then
+        If showinginjtiming3d = True Then
             injtiming3dform.update3d()
         End If
         Catch ex As Exception
@@ -595,7 +595,7 @@ Public Class form6
                 RaiseEvent writeinjtimbyte()
                 ' The gate reopens only after the event handlers and the 3D update have returned.
                 Me.Invoke(New MethodInvoker(Sub()
-                                                If showingspark13d = True Then injtiming3dform.update3d()
+                                                If showinginjtiming3d = True Then injtiming3dform.update3d()
                                                 writtencheck = Not resend
                                                 resend = False
                                             End Sub))
@@ -633,7 +633,7 @@ Public Class form6
                 senddataout()
                 RaiseEvent Write()
                 CheckColours()
-                If showingspark13d = True Then
+                If showinginjtiming3d = True Then
                     injtiming3dform.update3d()
                 End If
 
@@ -810,7 +810,7 @@ Public Class form6
             Next
 
             RaiseEvent Burn()
-            If showingspark13d = True Then
+            If showinginjtiming3d = True Then
                 injtiming3dform.update3d()
             End If
             CheckColours()
@@ -926,7 +926,7 @@ Public Class form6
 
             Label4.Text = "(%)"
         End If
-        If showingspark13d = True Then
+        If showinginjtiming3d = True Then
 
             injtiming3dform.drawgraph()
         End If
@@ -963,11 +963,11 @@ Public Class form6
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If showingspark13d = False Then
+        If showinginjtiming3d = False Then
             injtiming3dform = New injtiming3d
             injtiming3dform.MdiParent = Me.MdiParent
             injtiming3dform.Show()
-            showingspark13d = True
+            showinginjtiming3d = True
         Else
             injtiming3dform.BringToFront()
         End If
@@ -975,7 +975,7 @@ Public Class form6
     End Sub
 
     Private Sub closed3dinjtiming() Handles injtiming3dform.closedform
-        showingspark13d = False
+        showinginjtiming3d = False
     End Sub
 
     Private Sub kp3dinjtiming(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles injtiming3dform.keypressed
