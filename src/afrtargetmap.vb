@@ -26,23 +26,23 @@ Public Class afrtargetmap
 
     Private Sub afrtargetmap_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Main Map Code
-        Dim i, x, y, lastwidthdata As Integer
-        lastwidthdata = -40
+        Dim i, x, column, yoffset As Integer
+        yoffset = -40
         For x = 0 To 251 'init main 252 text boxes to zero
             changedsite(x) = False
             Buttons(x) = New sites
-            y = x Mod 18
+            column = x Mod 18
             ' "/" divides as Double and the assignment to Integer rounds, so subtracting 0.49
             ' gives floor division. For example, x = 17 gives 0.944 - 0.49 = 0.45, which is row 0,
             ' and x = 18 gives 0.51, which is row 1. A cell's index is row * 18 + column, and row
             ' 0 is the lowest load.
             i = (x / 18) - 0.49
             With Buttons(x)
-                ' With lastwidthdata at -40, row 0 has top 342 and row 13 has top 342 - 13 * 22 =
+                ' With yoffset at -40, row 0 has top 342 and row 13 has top 342 - 13 * 22 =
                 ' 56. Columns step 42 px from left 84, so cell (row, col) is drawn at (84 + 42 *
                 ' col, 342 - 22 * row).
-                .Width = 40 : .Height = 20 : .Top = 302 - i * 22 - lastwidthdata
-                .Left = 84 + y * 42 : .Tag = x : .Text = "0" : .MaxLength = 3 : .TextAlign = HorizontalAlignment.Center : .TabIndex = x + 3
+                .Width = 40 : .Height = 20 : .Top = 302 - i * 22 - yoffset
+                .Left = 84 + column * 42 : .Tag = x : .Text = "0" : .MaxLength = 3 : .TextAlign = HorizontalAlignment.Center : .TabIndex = x + 3
                 AddHandler .Click, AddressOf Me.X_Click
                 AddHandler .MouseDown, AddressOf pressdown
                 AddHandler .MouseMove, AddressOf moveover
@@ -364,14 +364,14 @@ Public Class afrtargetmap
 
     Sub tracer()
         Try
-            Dim Harvester1 As New MethodInvoker(AddressOf moveblob)
+            Dim moveinvoker As New MethodInvoker(AddressOf moveblob)
             While True
                 System.Threading.Thread.Sleep(35)
                 ' Controls may only be touched on the UI thread, so moveblob is marshalled with
                 ' Invoke. Any exception from moveblob ends this loop silently, including the one
                 ' Invoke raises once the form is disposed. That is what stops this thread on
                 ' close, and it also stops the marker for good after any other failure.
-                Invoke(Harvester1)
+                Invoke(moveinvoker)
             End While
         Catch
         End Try
@@ -379,7 +379,7 @@ Public Class afrtargetmap
 
     Private Sub moveblob()
         'MoveBlob
-        Dim blobx, bloby, line1x, line2x As Integer
+        Dim blobx, bloby, line1x, line2y As Integer
 
         ' The blob is 44 by 24 and sits 2 px left of and above the 40 by 20 cell. It therefore
         ' shows as a 2 px frame around the operating cell, because the cells were brought to front
@@ -426,11 +426,11 @@ Public Class afrtargetmap
             If tps < page5(2) Then 'if tps less than first load bin.. draw
                 ' 350 is the centre line of row 0 and 64 = 350 - 13 * 22 that of row 13. Load
                 ' outside the breakpoint range pins the line to the edge row.
-                line2x = 350
+                line2y = 350
             ElseIf tps > page5(15) Or loadbin = 13 Then
-                line2x = 64
+                line2y = 64
             Else
-                line2x = 350 - (22 * loadbin) - (22 * ((tps - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
+                line2y = 350 - (22 * loadbin) - (22 * ((tps - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
             End If
         ElseIf page5(29) = 0 Then
             ' For kPa axes, page5(29) picks the scale: kPa = 0.41 * raw - 1.0165 for 0, 0.8201 and
@@ -438,39 +438,39 @@ Public Class afrtargetmap
             ' 39.98 kPa. Here every value other than 0 or 1 takes the third scale, while
             ' copyaxissitesin sets labels for it only when page5(29) is exactly 2.
             If map < (0.41 * page5(2) - 1.0165) Then 'if map less than first load bin.. draw
-                line2x = 350
+                line2y = 350
             ElseIf map > (0.41 * page5(15) - 1.0165) Or loadbin = 13 Then
-                line2x = 64
+                line2y = 64
             Else
-                line2x = 350 - (22 * loadbin) - (22 * ((map - (0.41 * page5(2 + loadbin) - 1.0165)) / ((0.41 * page5(3 + loadbin) - 1.0165) - (0.41 * page5(2 + loadbin) - 1.0165))))
+                line2y = 350 - (22 * loadbin) - (22 * ((map - (0.41 * page5(2 + loadbin) - 1.0165)) / ((0.41 * page5(3 + loadbin) - 1.0165) - (0.41 * page5(2 + loadbin) - 1.0165))))
             End If
         ElseIf page5(29) = 1 Then
             If map < (0.8201 * page5(2) - 2.033) Then 'if map less than first load bin.. draw
-                line2x = 350
+                line2y = 350
             ElseIf map > (0.8201 * page5(15) - 2.033) Or loadbin = 13 Then
-                line2x = 64
+                line2y = 64
             Else
-                line2x = 350 - (22 * loadbin) - (22 * ((map - (0.8201 * page5(2 + loadbin) - 2.033)) / ((0.8201 * page5(3 + loadbin) - 2.033) - (0.8201 * page5(2 + loadbin) - 2.033))))
+                line2y = 350 - (22 * loadbin) - (22 * ((map - (0.8201 * page5(2 + loadbin) - 2.033)) / ((0.8201 * page5(3 + loadbin) - 2.033) - (0.8201 * page5(2 + loadbin) - 2.033))))
             End If
         Else
             If map < (1.2301 * page5(2) - 3.0495) Then 'if map less than first load bin.. draw
-                line2x = 350
+                line2y = 350
             ElseIf map > (1.2301 * page5(15) - 3.0495) Or loadbin = 13 Then
-                line2x = 64
+                line2y = 64
             Else
-                line2x = 350 - (22 * loadbin) - (22 * ((map - (1.2301 * page5(2 + loadbin) - 3.0495)) / ((1.2301 * page5(3 + loadbin) - 3.0495) - (1.2301 * page5(2 + loadbin) - 3.0495))))
+                line2y = 350 - (22 * loadbin) - (22 * ((map - (1.2301 * page5(2 + loadbin) - 3.0495)) / ((1.2301 * page5(3 + loadbin) - 3.0495) - (1.2301 * page5(2 + loadbin) - 3.0495))))
             End If
         End If
 
         'lines(0) = Horizontal line
-        lines(0).SetBounds((79 + (rpmbin * 42)), (line2x), 5, 3)
+        lines(0).SetBounds((79 + (rpmbin * 42)), (line2y), 5, 3)
         'lines(2) = Horizontal line
-        lines(2).SetBounds((124 + (rpmbin * 42)), (line2x), 5, 3)
+        lines(2).SetBounds((124 + (rpmbin * 42)), (line2y), 5, 3)
 
         'lines(7) = Horizontal line below
-        lines(7).SetBounds((77 + (rpmbin * 42)), (line2x) + 1, 7, 1)
+        lines(7).SetBounds((77 + (rpmbin * 42)), (line2y) + 1, 7, 1)
         'lines(5) = Horizontal line
-        lines(5).SetBounds((124 + (rpmbin * 42)), (line2x) + 1, 7, 1)
+        lines(5).SetBounds((124 + (rpmbin * 42)), (line2y) + 1, 7, 1)
 
         If Not powerenable Then
             ' Yellow marks the drag selection that changevalmapadjust edits, and the selection is

@@ -378,17 +378,17 @@ Public Class Form2
         Catch : End Try
     End Sub
     Private Sub moveblob()
-        Dim rpmbinret As Integer, loadbinret As Integer
-        rpmbinret = 82 + (Module1.rpmbin * 42)
-        loadbinret = 340 - (Module1.loadbin * 22)
+        Dim linex As Integer, liney As Integer
+        linex = 82 + (Module1.rpmbin * 42)
+        liney = 340 - (Module1.loadbin * 22)
         ' The black panels are 4 pixels larger than a cell and sit 2 pixels up and left, leaving a
         ' frame around the live cell. rpmbin 0 gives left 82 for a cell at 84; loadbin 0 gives top
         ' 340 for a cell at 342.
-        Panel3.SetBounds(rpmbinret, loadbinret, Panel3.Width, Panel3.Height)
+        Panel3.SetBounds(linex, liney, Panel3.Width, Panel3.Height)
         ' Panel4 and Panel5 use the coordinates of Panel1 and Panel2, so the same frame lands on
         ' the matching axis boxes: left 2 + rpmbin * 42 and top 288 - loadbin * 22.
-        Panel4.SetBounds(rpmbinret - 80, 2, 44, 24)
-        Panel5.SetBounds(2, loadbinret - 52, 32, 24)
+        Panel4.SetBounds(linex - 80, 2, 44, 24)
+        Panel5.SetBounds(2, liney - 52, 32, 24)
 
         ' Breakpoint page5(141 + rpmbin) maps to the centre of its column (103 for column 0), and
         ' the fraction of the way to the next breakpoint adds up to 42 pixels. With breakpoints 20
@@ -396,16 +396,16 @@ Public Class Form2
         ' first breakpoint it stays at 103; in the last column it is pinned at 817, the centre of
         ' column 17.
         If (Module1.rpmbin = 17) Then
-            rpmbinret = 817
+            linex = 817
         ElseIf Module1.rpm / 50 < Module1.page5(141) Then
-            rpmbinret = 103
+            linex = 103
         Else
-            rpmbinret = 103 + (42 * Module1.rpmbin) + 42 * ((Module1.rpm / 50 - Module1.page5(141 + Module1.rpmbin)) / (Module1.page5(142 + Module1.rpmbin) - Module1.page5(141 + Module1.rpmbin)))
+            linex = 103 + (42 * Module1.rpmbin) + 42 * ((Module1.rpm / 50 - Module1.page5(141 + Module1.rpmbin)) / (Module1.page5(142 + Module1.rpmbin) - Module1.page5(141 + Module1.rpmbin)))
         End If
-        lines(1).SetBounds(rpmbinret, 337 - (Module1.loadbin * 22), 3, 5)
-        lines(3).SetBounds(rpmbinret, 362 - (Module1.loadbin * 22), 3, 5)
-        lines(6).SetBounds(rpmbinret + 1, 335 - (Module1.loadbin * 22), 1, 7)
-        lines(4).SetBounds(rpmbinret + 1, 362 - (Module1.loadbin * 22), 1, 7)
+        lines(1).SetBounds(linex, 337 - (Module1.loadbin * 22), 3, 5)
+        lines(3).SetBounds(linex, 362 - (Module1.loadbin * 22), 3, 5)
+        lines(6).SetBounds(linex + 1, 335 - (Module1.loadbin * 22), 1, 7)
+        lines(4).SetBounds(linex + 1, 362 - (Module1.loadbin * 22), 1, 7)
 
         ' page5(71) non-zero selects throttle position for load. Otherwise load is MAP, and
         ' page5(29) chooses one of three conversions from axis codes to kPa. These must match the
@@ -413,48 +413,48 @@ Public Class Form2
         ' than 0 or 1 uses the third conversion here.
         If Module1.page5(71) <> 0 Then
             If Module1.tps < Module1.page5(2) Then
-                loadbinret = 350
+                liney = 350
             ElseIf Module1.tps > Module1.page5(15) Or Module1.loadbin = 13 Then
-                loadbinret = 64
+                liney = 64
             Else
                 ' 350 is the centre of row 0 and 64 that of row 13 (350 - 13 * 22). The fraction
                 ' between page5(2 + loadbin) and the next breakpoint raises the mark by up to 22
                 ' pixels.
-                loadbinret = 350 - (22 * Module1.loadbin) - 22 * ((Module1.tps - Module1.page5(2 + Module1.loadbin)) / (Module1.page5(3 + Module1.loadbin) - Module1.page5(2 + Module1.loadbin)))
+                liney = 350 - (22 * Module1.loadbin) - 22 * ((Module1.tps - Module1.page5(2 + Module1.loadbin)) / (Module1.page5(3 + Module1.loadbin) - Module1.page5(2 + Module1.loadbin)))
             End If
         ElseIf Module1.page5(29) = 0 Then
             ' Example with page5(29) = 0: a code of 100 is 0.41 * 100 - 1.0165 = 39.98 kPa.
             If Module1.map < (0.41 * Module1.page5(2) - 1.0165) Then
-                loadbinret = 350
+                liney = 350
             ElseIf Module1.map > (0.41 * Module1.page5(15) - 1.0165) Or Module1.loadbin = 13 Then
-                loadbinret = 64
+                liney = 64
             Else
-                loadbinret = 350 - (22 * Module1.loadbin) - 22 * ((Module1.map - (0.41 * Module1.page5(2 + Module1.loadbin) - 1.0165)) / ((0.41 * Module1.page5(3 + Module1.loadbin) - 1.0165) - (0.41 * Module1.page5(2 + Module1.loadbin) - 1.0165)))
+                liney = 350 - (22 * Module1.loadbin) - 22 * ((Module1.map - (0.41 * Module1.page5(2 + Module1.loadbin) - 1.0165)) / ((0.41 * Module1.page5(3 + Module1.loadbin) - 1.0165) - (0.41 * Module1.page5(2 + Module1.loadbin) - 1.0165)))
             End If
         ElseIf Module1.page5(29) = 1 Then
             If Module1.map < (0.8201 * Module1.page5(2) - 2.033) Then
-                loadbinret = 350
+                liney = 350
             ElseIf Module1.map > (0.8201 * Module1.page5(15) - 2.033) Or Module1.loadbin = 13 Then
-                loadbinret = 64
+                liney = 64
             Else
-                loadbinret = 350 - (22 * Module1.loadbin) - 22 * ((Module1.map - (0.8201 * Module1.page5(2 + Module1.loadbin) - 2.033)) / ((0.8201 * Module1.page5(3 + Module1.loadbin) - 2.033) - (0.8201 * Module1.page5(2 + Module1.loadbin) - 2.033)))
+                liney = 350 - (22 * Module1.loadbin) - 22 * ((Module1.map - (0.8201 * Module1.page5(2 + Module1.loadbin) - 2.033)) / ((0.8201 * Module1.page5(3 + Module1.loadbin) - 2.033) - (0.8201 * Module1.page5(2 + Module1.loadbin) - 2.033)))
             End If
         Else
             If Module1.map < (1.2301 * Module1.page5(2) - 3.0495) Then
-                loadbinret = 350
+                liney = 350
             ElseIf Module1.map > (1.2301 * Module1.page5(15) - 3.0495) Or Module1.loadbin = 13 Then
-                loadbinret = 64
+                liney = 64
             Else
-                loadbinret = 350 - (22 * Module1.loadbin) - 22 * ((Module1.map - (1.2301 * Module1.page5(2 + Module1.loadbin) - 3.0495)) / ((1.2301 * Module1.page5(3 + Module1.loadbin) - 3.0495) - (1.2301 * Module1.page5(2 + Module1.loadbin) - 3.0495)))
+                liney = 350 - (22 * Module1.loadbin) - 22 * ((Module1.map - (1.2301 * Module1.page5(2 + Module1.loadbin) - 3.0495)) / ((1.2301 * Module1.page5(3 + Module1.loadbin) - 3.0495) - (1.2301 * Module1.page5(2 + Module1.loadbin) - 3.0495)))
             End If
         End If
 
         ' The horizontal ticks take only the interpolated load; their column follows rpmbin
         ' without interpolation.
-        lines(0).SetBounds(79 + (Module1.rpmbin * 42), loadbinret, 5, 3)
-        lines(2).SetBounds(124 + (Module1.rpmbin * 42), loadbinret, 5, 3)
-        lines(7).SetBounds(77 + (Module1.rpmbin * 42), loadbinret + 1, 7, 1)
-        lines(5).SetBounds(124 + (Module1.rpmbin * 42), loadbinret + 1, 7, 1)
+        lines(0).SetBounds(79 + (Module1.rpmbin * 42), liney, 5, 3)
+        lines(2).SetBounds(124 + (Module1.rpmbin * 42), liney, 5, 3)
+        lines(7).SetBounds(77 + (Module1.rpmbin * 42), liney + 1, 7, 1)
+        lines(5).SetBounds(124 + (Module1.rpmbin * 42), liney + 1, 7, 1)
 
         If powerenable = False Then
             ' In normal mode the cell left behind goes back to pale green. In power run mode it
@@ -624,12 +624,11 @@ Public Class Form2
                 End Try
             ElseIf e.KeyCode = Keys.Right Then
                 Try
-                    ' This local max is only the column limit and hides the field max used for the
-                    ' value range. With partial access the cursor stops at column 2, the last one
-                    ' Panel6 leaves visible.
-                    Dim max As Integer
-                    If Module1.partialaccess = True Then max = 2 Else max = 17
-                    If Module1.keysitex < max Then
+                    ' With partial access the cursor stops at column 2, the last one Panel6 leaves
+                    ' visible.
+                    Dim lastcolumn As Integer
+                    If Module1.partialaccess = True Then lastcolumn = 2 Else lastcolumn = 17
+                    If Module1.keysitex < lastcolumn Then
                         ' Before leaving a cell, an out-of-range value is reverted from page0. If
                         ' the text is not a number, the Catch restores it and the cursor stays
                         ' put.
@@ -828,8 +827,8 @@ Public Class Form2
                         ' The name check matches only TextBox1 to TextBox14, the load labels
                         ' inside Panel2.
                         If TypeOf ctl Is TextBox And ctl.Name = "TextBox" & loop1 Then
-                            Dim mydouble As Integer = CInt((0.41 * Module1.page5(16 - loop1)) - 1.0165)
-                            If mydouble >= 0 Then ctl.Text = mydouble Else ctl.Text = 0
+                            Dim kpa As Integer = CInt((0.41 * Module1.page5(16 - loop1)) - 1.0165)
+                            If kpa >= 0 Then ctl.Text = kpa Else ctl.Text = 0
                         End If
                     Next loop1
                 Next
@@ -839,8 +838,8 @@ Public Class Form2
                     Dim loop1 As Integer
                     For loop1 = 1 To 14
                         If TypeOf ctl Is TextBox And ctl.Name = "TextBox" & loop1 Then
-                            Dim mydouble = CInt((0.8201 * Module1.page5(16 - loop1)) - 2.033)
-                            If mydouble >= 0 Then ctl.Text = mydouble Else ctl.Text = 0
+                            Dim kpa = CInt((0.8201 * Module1.page5(16 - loop1)) - 2.033)
+                            If kpa >= 0 Then ctl.Text = kpa Else ctl.Text = 0
                         End If
                     Next loop1
                 Next
@@ -850,8 +849,8 @@ Public Class Form2
                     Dim loop1 As Integer
                     For loop1 = 1 To 14
                         If TypeOf ctl Is TextBox And ctl.Name = "TextBox" & loop1 Then
-                            Dim mydouble = CInt((1.2301 * Module1.page5(16 - loop1)) - 3.0495)
-                            If mydouble >= 0 Then ctl.Text = mydouble Else ctl.Text = 0
+                            Dim kpa = CInt((1.2301 * Module1.page5(16 - loop1)) - 3.0495)
+                            If kpa >= 0 Then ctl.Text = kpa Else ctl.Text = 0
                         End If
                     Next loop1
                 Next

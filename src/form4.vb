@@ -899,7 +899,7 @@ Public Class form4
             If page5(29) = 0 Then
                 Dim ctrl As Control
                 Dim ct As Integer
-                Dim TmpInt As Integer
+                Dim kpa As Integer
 
                 For Each ctrl In Panel2.Controls
                     For ct = 1 To 14
@@ -908,9 +908,9 @@ Public Class form4
                         If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & ct Then
                             ' The Integer assignment rounds. For example, raw 100 gives 39.98,
                             ' shown as 40, and raw 0 gives -1.0165, clamped to 0.
-                            TmpInt = (0.41 * page5(16 - ct) - 1.0165)
-                            If TmpInt >= 0 Then
-                                ctrl.Text = (TmpInt)
+                            kpa = (0.41 * page5(16 - ct) - 1.0165)
+                            If kpa >= 0 Then
+                                ctrl.Text = (kpa)
                             Else
                                 ctrl.Text = (0)
                             End If
@@ -923,14 +923,14 @@ Public Class form4
             ElseIf page5(29) = 1 Then
                 Dim ctrl As Control
                 Dim ct As Integer
-                Dim TmpInt As Integer
+                Dim kpa As Integer
                 For Each ctrl In Panel2.Controls
                     For ct = 1 To 14
 
                         If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & ct Then
-                            TmpInt = ((0.8201 * page5(16 - ct) - 2.033))
-                            If TmpInt >= 0 Then
-                                ctrl.Text = (TmpInt)
+                            kpa = ((0.8201 * page5(16 - ct) - 2.033))
+                            If kpa >= 0 Then
+                                ctrl.Text = (kpa)
                             Else : ctrl.Text = (0)
                             End If
                         End If
@@ -941,14 +941,14 @@ Public Class form4
             ElseIf page5(29) = 2 Then
                 Dim ctrl As Control
                 Dim ct As Integer
-                Dim TmpInt As Integer
+                Dim kpa As Integer
                 For Each ctrl In Panel2.Controls
                     For ct = 1 To 14
 
                         If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & ct Then
-                            TmpInt = ((1.2301 * page5(16 - ct) - 3.0495))
-                            If TmpInt >= 0 Then
-                                ctrl.Text = (TmpInt)
+                            kpa = ((1.2301 * page5(16 - ct) - 3.0495))
+                            If kpa >= 0 Then
+                                ctrl.Text = (kpa)
                             Else : ctrl.Text = (0)
                             End If
                         End If

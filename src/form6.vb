@@ -429,67 +429,67 @@ Public Class form6
         Panel3.SetBounds(newxpos, newypos, Panel3.Width, Panel3.Height)
         Panel4.SetBounds((newxpos - 80), 2, 44, 24)
         Panel5.SetBounds(2, (newypos - 52), 32, 24)
-        Dim lineourpos As Integer
+        Dim linepos As Integer
 
         ' The last column pins the tick at its left edge, 103 + 42 * 17, instead of reading a site
         ' past the end of the axis.
         If rpmbin = 17 Then
-            lineourpos = 817
+            linepos = 817
         ElseIf (rpm / 50) < page5(141) Then
-            lineourpos = 103
+            linepos = 103
         Else
             ' Places the tick within the RPM bin by interpolating between axis sites stored in 50
             ' rpm units. Example: rpmbin 3, sites 60 and 70, rpm 3250 gives 65, so 103 + 126 + 42
             ' * 5 / 10 = 250.
-            lineourpos = 103 + (42 * rpmbin) + ((42) * (((rpm / 50) - page5(141 + rpmbin))) / (page5(142 + rpmbin) - page5(141 + rpmbin)))
+            linepos = 103 + (42 * rpmbin) + ((42) * (((rpm / 50) - page5(141 + rpmbin))) / (page5(142 + rpmbin) - page5(141 + rpmbin)))
         End If
-        lines(1).SetBounds((lineourpos), 337 - (loadbin * 22), 3, 5)
-        lines(3).SetBounds((lineourpos), 362 - (loadbin * 22), 3, 5)
-        lines(6).SetBounds((lineourpos + 1), 337 - (loadbin * 22) - 2, 1, 7)
-        lines(4).SetBounds((lineourpos + 1), 362 - (loadbin * 22), 1, 7)
+        lines(1).SetBounds((linepos), 337 - (loadbin * 22), 3, 5)
+        lines(3).SetBounds((linepos), 362 - (loadbin * 22), 3, 5)
+        lines(6).SetBounds((linepos + 1), 337 - (loadbin * 22) - 2, 1, 7)
+        lines(4).SetBounds((linepos + 1), 362 - (loadbin * 22), 1, 7)
 
         ' A non-zero page5(71) selects throttle position as the load axis. Otherwise load is MAP
         ' in kPa, scaled from the raw site by the factor page5(29) selects, the same conversions
         ' copyaxissitesin uses.
         If page5(71) <> 0 Then
             If tps < page5(2) Then ' atm
-                lineourpos = 350
+                linepos = 350
             ElseIf tps > page5(15) Or loadbin = 13 Then
-                lineourpos = 64
+                linepos = 64
             Else
                 ' The vertical counterpart: 350 is the bottom of row 0, 22 px per row, plus the
                 ' fraction of the way between load sites loadbin and loadbin + 1.
-                lineourpos = 350 - (22 * loadbin) - (22 * (((tps) - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
+                linepos = 350 - (22 * loadbin) - (22 * (((tps) - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
             End If
         ElseIf page5(29) = 0 Then
             If map < ((0.41 * page5(2)) - 1.0165) Then
-                lineourpos = 350
+                linepos = 350
             ElseIf map > (0.41 * ((page5(15))) - 1.0165) Or loadbin = 13 Then
-                lineourpos = 64
+                linepos = 64
             Else
-                lineourpos = 350 - (22 * loadbin) - (22 * ((map - ((0.41 * page5(2 + loadbin)) - 1.0165)) / ((0.41 * page5(3 + loadbin)) - 1.0165 - ((0.41 * page5(2 + loadbin)) - 1.0165))))
+                linepos = 350 - (22 * loadbin) - (22 * ((map - ((0.41 * page5(2 + loadbin)) - 1.0165)) / ((0.41 * page5(3 + loadbin)) - 1.0165 - ((0.41 * page5(2 + loadbin)) - 1.0165))))
             End If
         ElseIf page5(29) = 1 Then
             If map < (0.8201 * page5(2)) - 2.033 Then
-                lineourpos = 350
+                linepos = 350
             ElseIf map > (0.8201 * (page5(15))) - 2.033 Or loadbin = 13 Then
-                lineourpos = 64
+                linepos = 64
             Else
-                lineourpos = 350 - (22 * loadbin) - (22 * ((map - ((0.8201 * page5(2 + loadbin)) - 2.033)) / ((0.8201 * page5(3 + loadbin)) - 2.033 - ((0.8201 * page5(2 + loadbin)) - 2.033))))
+                linepos = 350 - (22 * loadbin) - (22 * ((map - ((0.8201 * page5(2 + loadbin)) - 2.033)) / ((0.8201 * page5(3 + loadbin)) - 2.033 - ((0.8201 * page5(2 + loadbin)) - 2.033))))
             End If
         Else
             If map < 1.2301 * page5(2) - 3.0495 Then
-                lineourpos = 350
+                linepos = 350
             ElseIf map > (1.2301 * (page5(15))) - 3.0495 Or loadbin = 13 Then
-                lineourpos = 64
+                linepos = 64
             Else
-                lineourpos = 350 - (22 * loadbin) - (22 * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / ((1.2301 * page5(3 + loadbin)) - 3.0495 - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
+                linepos = 350 - (22 * loadbin) - (22 * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / ((1.2301 * page5(3 + loadbin)) - 3.0495 - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
             End If
         End If
-        lines(0).SetBounds((79 + (rpmbin * 42)), lineourpos, 5, 3)
-        lines(2).SetBounds((82 + 42 + (rpmbin * 42)), lineourpos, 5, 3)
-        lines(7).SetBounds(77 + (rpmbin * 42), lineourpos + 1, 7, 1)
-        lines(5).SetBounds(82 + 42 + (rpmbin * 42), lineourpos + 1, 7, 1)
+        lines(0).SetBounds((79 + (rpmbin * 42)), linepos, 5, 3)
+        lines(2).SetBounds((82 + 42 + (rpmbin * 42)), linepos, 5, 3)
+        lines(7).SetBounds(77 + (rpmbin * 42), linepos + 1, 7, 1)
+        lines(5).SetBounds(82 + 42 + (rpmbin * 42), linepos + 1, 7, 1)
 
         ' With power run on, cells the live point has passed keep the darker colour, leaving a
         ' trail. Without it, the previous cell returns to the base colour.
@@ -861,7 +861,7 @@ Public Class form6
         TextBox32.Text = page5(158) * 50
 
         Dim ctrl As Control
-        Dim t, y As Integer
+        Dim t, kpa As Integer
         If page5(71) = 0 Then
             If page5(29) = 0 Then
                 For Each ctrl In Panel2.Controls
@@ -870,11 +870,11 @@ Public Class form6
                             ' TextBox t shows site page5(16 - t): TextBox1 at the top gets
                             ' page5(15), and TextBox14 at the bottom gets page5(2), matching row 0
                             ' at the bottom. Boxes are matched by name, so renaming them breaks
-                            ' the axis. y is an Integer: raw 100 gives 41 - 1.0165 = 39.98, shown
+                            ' the axis. kpa is an Integer: raw 100 gives 41 - 1.0165 = 39.98, shown
                             ' as 40. Negative results show 0.
-                            y = (0.41 * page5(16 - t)) - 1.0165
-                            If y >= 0 Then
-                                ctrl.Text = y
+                            kpa = (0.41 * page5(16 - t)) - 1.0165
+                            If kpa >= 0 Then
+                                ctrl.Text = kpa
                             Else
                                 ctrl.Text = 0
                             End If
@@ -888,9 +888,9 @@ Public Class form6
                 For Each ctrl In Panel2.Controls
                     For t = 1 To 14
                         If TypeOf ctrl Is TextBox And ctrl.Name = ("TextBox" & t) Then
-                            y = (0.8201 * page5(16 - t)) - 2.033
-                            If y >= 0 Then
-                                ctrl.Text = y
+                            kpa = (0.8201 * page5(16 - t)) - 2.033
+                            If kpa >= 0 Then
+                                ctrl.Text = kpa
                             Else
                                 ctrl.Text = 0
                             End If
@@ -903,9 +903,9 @@ Public Class form6
                 For Each ctrl In Panel2.Controls
                     For t = 1 To 14
                         If TypeOf ctrl Is TextBox And ctrl.Name = ("TextBox" & t) Then
-                            y = (1.2301 * page5(16 - t)) - 3.0495
-                            If y >= 0 Then
-                                ctrl.Text = y
+                            kpa = (1.2301 * page5(16 - t)) - 3.0495
+                            If kpa >= 0 Then
+                                ctrl.Text = kpa
                             Else
                                 ctrl.Text = 0
                             End If

@@ -36,7 +36,7 @@ Public Class fuel2form
     Public Event ClosedForm()
     Private Sub fuel2form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim x As Integer
-        Dim top As Integer = -40
+        Dim yoffset As Integer = -40
         For x = 0 To 251
             changedsite(x) = False
             Buttons(x) = New sites()
@@ -52,7 +52,7 @@ Public Class fuel2form
             Buttons(x).Height = 20
             ' Row 0 sits lowest, at top 342, and row 13 highest, at 56. Load rises up the screen,
             ' so the Up key increases the row.
-            Buttons(x).Top = 302 - (y_pos * 22) - top
+            Buttons(x).Top = 302 - (y_pos * 22) - yoffset
             Buttons(x).Left = 84 + x_pos * 42
             Buttons(x).Tag = x
             Buttons(x).Text = "0"
@@ -364,89 +364,88 @@ Public Class fuel2form
     End Sub
     Sub tracer()
         Try
-            Dim dImage As New System.Windows.Forms.MethodInvoker(AddressOf moveblob)
+            Dim moveinvoker As New System.Windows.Forms.MethodInvoker(AddressOf moveblob)
             While True
                 Threading.Thread.Sleep(35)
-                Me.Invoke(dImage)
+                Me.Invoke(moveinvoker)
             End While
         Catch
         End Try
     End Sub
     Private Sub moveblob()
-        Dim x, y As Integer
-        Dim ypos As Integer = (82 + (rpmbin * 42))
-        Dim xpos As Integer = 340 - (loadbin * 22)
-        ' ypos holds the horizontal position and xpos the vertical one. The cursor frame sits 2 px
-        ' outside the cell. Panel4 and Panel5 use offsets of 80 and 52 because they sit inside
-        ' Panel1 and Panel2.
-        Panel3.SetBounds(ypos, xpos, Panel3.Width, Panel3.Height)
-        Panel4.SetBounds(ypos - 80, 2, 44, 24)
-        Panel5.SetBounds(2, xpos - 52, 32, 24)
+        Dim linex, liney As Integer
+        Dim xpos As Integer = (82 + (rpmbin * 42))
+        Dim ypos As Integer = 340 - (loadbin * 22)
+        ' The cursor frame sits 2 px outside the cell. Panel4 and Panel5 use offsets of 80 and 52
+        ' because they sit inside Panel1 and Panel2.
+        Panel3.SetBounds(xpos, ypos, Panel3.Width, Panel3.Height)
+        Panel4.SetBounds(xpos - 80, 2, 44, 24)
+        Panel5.SetBounds(2, ypos - 52, 32, 24)
 
         'start moving lines
         If rpmbin = 17 Then
             ' The last column has no next site, so the mark stays at its centre, 103 + 17 * 42.
-            y = 817
+            linex = 817
         Else
             ' Engine speed axis bytes are in 50 rpm steps, hence rpm / 50. The mark is placed
             ' proportionally between this site and the next. With sites 20 and 30, rpm 1250 and
             ' rpmbin 2 give 103 + 84 + 21 = 208. Adjacent sites must differ, or the fraction
             ' divides by zero.
             If (rpm / 50) < page5(141) Then
-                y = 103
+                linex = 103
             Else
-                y = 103 + (42 * rpmbin) + (42 * (((rpm / 50) - page5(141 + rpmbin)) / (page5(142 + rpmbin) - page5(141 + rpmbin))))
+                linex = 103 + (42 * rpmbin) + (42 * (((rpm / 50) - page5(141 + rpmbin)) / (page5(142 + rpmbin) - page5(141 + rpmbin))))
             End If
         End If
-        lines(1).SetBounds(y, 337 - (loadbin * 22), 3, 5)
-        lines(3).SetBounds(y, 362 - (loadbin * 22), 3, 5)
-        lines(6).SetBounds(y + 1, 335 - (loadbin * 22), 1, 7)
-        lines(4).SetBounds(y + 1, 362 - (loadbin * 22), 1, 7)
+        lines(1).SetBounds(linex, 337 - (loadbin * 22), 3, 5)
+        lines(3).SetBounds(linex, 362 - (loadbin * 22), 3, 5)
+        lines(6).SetBounds(linex + 1, 335 - (loadbin * 22), 1, 7)
+        lines(4).SetBounds(linex + 1, 362 - (loadbin * 22), 1, 7)
 
         ' A non-zero page5(71) uses the TPS axis page5(2) to page5(15) directly. Otherwise the
         ' load axis bytes are converted to kPa with the same formulas that label the axis in
         ' copyaxissitesin, so the mark lines up with the printed values.
         If page5(71) <> 0 Then
             If tps < page5(2) Then
-                x = 350
+                liney = 350
             ElseIf tps > page5(15) Or (loadbin = 13) Then
-                x = 64
+                liney = 64
             Else
                 ' 350 is the centre of row 0 and each row is 22 px higher. 64 = 350 - 13 * 22 is
                 ' the top row.
-                x = 350 - (22 * loadbin) - (22 * ((tps - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
+                liney = 350 - (22 * loadbin) - (22 * ((tps - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
             End If
         ElseIf page5(29) = 0 Then 'dump valve disabled
             If map < ((0.41 * page5(2)) - 1.0165) Then
-                x = 350
+                liney = 350
             ElseIf map > ((0.41 * page5(15)) - 1.0165) Or (loadbin = 13) Then
-                x = 64
+                liney = 64
             Else
-                x = 350 - (22 * loadbin) - (22 * ((map - ((0.41 * page5(2 + loadbin)) - 1.0165)) / (((0.41 * page5(3 + loadbin)) - 1.0165) - ((0.41 * page5(2 + loadbin)) - 1.0165))))
+                liney = 350 - (22 * loadbin) - (22 * ((map - ((0.41 * page5(2 + loadbin)) - 1.0165)) / (((0.41 * page5(3 + loadbin)) - 1.0165) - ((0.41 * page5(2 + loadbin)) - 1.0165))))
             End If
         ElseIf page5(29) = 1 Then 'dump valve ENABLED
             If map < ((0.8201 * page5(2)) - 2.033) Then
-                x = 350
+                liney = 350
             ElseIf map > ((0.8201 * page5(15)) - 2.033) Or (loadbin = 13) Then
-                x = 64
+                liney = 64
             Else
-                x = 350 - (22 * loadbin) - (22 * ((map - ((0.8201 * page5(2 + loadbin)) - 2.033)) / (((0.8201 * page5(3 + loadbin)) - 2.033) - ((0.8201 * page5(2 + loadbin)) - 2.033))))
+                liney = 350 - (22 * loadbin) - (22 * ((map - ((0.8201 * page5(2 + loadbin)) - 2.033)) / (((0.8201 * page5(3 + loadbin)) - 2.033) - ((0.8201 * page5(2 + loadbin)) - 2.033))))
             End If
         Else
             ' Any page5(29) value other than 0 or 1 uses this scale here, while copyaxissitesin
             ' labels only values 0 to 2.
             If map < ((1.2301 * page5(2)) - 3.0495) Then
-                x = 350
+                liney = 350
             ElseIf map > ((1.2301 * page5(15)) - 3.0495) Or (loadbin = 13) Then
-                x = 64
+                liney = 64
             Else
-                x = 350 - (22 * loadbin) - (22 * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / (((1.2301 * page5(3 + loadbin)) - 3.0495) - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
+                liney = 350 - (22 * loadbin) - (22 * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / (((1.2301 * page5(3 + loadbin)) - 3.0495) - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
             End If
         End If
-        lines(0).SetBounds(79 + (rpmbin * 42), x, 5, 3)
-        lines(2).SetBounds(124 + (rpmbin * 42), x, 5, 3)
-        lines(7).SetBounds(77 + (rpmbin * 42), x + 1, 7, 1)
-        lines(5).SetBounds(124 + (rpmbin * 42), x + 1, 7, 1)
+        lines(0).SetBounds(79 + (rpmbin * 42), liney, 5, 3)
+        lines(2).SetBounds(124 + (rpmbin * 42), liney, 5, 3)
+        lines(7).SetBounds(77 + (rpmbin * 42), liney + 1, 7, 1)
+        lines(5).SetBounds(124 + (rpmbin * 42), liney + 1, 7, 1)
         ' In power run mode, cells the engine has visited stay dark green and leave a trail.
         ' Otherwise the previous key cell is restored to plain green.
         If powerenable = False Then
@@ -810,47 +809,47 @@ Public Class fuel2form
                 ' Load labels are matched by name. TextBox1 is the top row and TextBox14 the
                 ' bottom, so x = 1 shows page5(15) and x = 14 shows page5(2). Renaming these boxes
                 ' breaks the labels.
-                For Each Control As Control In Panel2.Controls
+                For Each ctrl As Control In Panel2.Controls
                     Dim x As Integer
                     For x = 1 To 14
-                        If TypeOf (Control) Is TextBox And Control.Name = "TextBox" & x.ToString Then
+                        If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & x.ToString Then
                             ' With page5(29) = 0, a byte of 100 gives 0.41 * 100 - 1.0165 = 39.98,
                             ' rounded to 40 kPa. Results below 0 show as 0.
-                            Dim py As Integer = 0.41 * page5(16 - x) - 1.0165
-                            If py >= 0 Then
-                                Control.Text = py.ToString
+                            Dim kpa As Integer = 0.41 * page5(16 - x) - 1.0165
+                            If kpa >= 0 Then
+                                ctrl.Text = kpa.ToString
                             Else
-                                Control.Text = "0"
+                                ctrl.Text = "0"
                             End If
                         End If
                     Next
                 Next
                 Label4.Text = "(kPa)"
             ElseIf page5(29) = 1 Then
-                For Each Control As Control In Panel2.Controls
+                For Each ctrl As Control In Panel2.Controls
                     Dim x As Integer
                     For x = 1 To 14
-                        If TypeOf (Control) Is TextBox And Control.Name = "TextBox" & x.ToString Then
-                            Dim py As Integer = 0.8201 * page5(16 - x) - 2.033
-                            If py >= 0 Then
-                                Control.Text = py.ToString
+                        If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & x.ToString Then
+                            Dim kpa As Integer = 0.8201 * page5(16 - x) - 2.033
+                            If kpa >= 0 Then
+                                ctrl.Text = kpa.ToString
                             Else
-                                Control.Text = "0"
+                                ctrl.Text = "0"
                             End If
                         End If
                     Next
                 Next
                 Label4.Text = "(kPa)"
             ElseIf page5(29) = 2 Then
-                For Each Control As Control In Panel2.Controls
+                For Each ctrl As Control In Panel2.Controls
                     Dim x As Integer
                     For x = 1 To 14
-                        If TypeOf (Control) Is TextBox And Control.Name = "TextBox" & x.ToString Then
-                            Dim py As Integer = 1.2301 * page5(16 - x) - 3.0495
-                            If py >= 0 Then
-                                Control.Text = py.ToString
+                        If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & x.ToString Then
+                            Dim kpa As Integer = 1.2301 * page5(16 - x) - 3.0495
+                            If kpa >= 0 Then
+                                ctrl.Text = kpa.ToString
                             Else
-                                Control.Text = "0"
+                                ctrl.Text = "0"
                             End If
                         End If
                     Next
@@ -859,11 +858,11 @@ Public Class fuel2form
             End If
         Else
             ' TPS axis values are shown as stored and labelled in percent.
-            For Each Control As Control In Panel2.Controls
+            For Each ctrl As Control In Panel2.Controls
                 Dim x As Integer
                 For x = 1 To 14
-                    If TypeOf (Control) Is TextBox And Control.Name = "TextBox" & x.ToString Then
-                        Control.Text = page5(16 - x)
+                    If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & x.ToString Then
+                        ctrl.Text = page5(16 - x)
                     End If
                 Next
             Next

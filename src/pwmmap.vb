@@ -379,74 +379,74 @@ Public Class pwmmap
     End Sub
 
     Private Sub moveblob()
-        Dim sub20, sub32 As Integer
+        Dim linex, liney As Integer
         ' The 44 x 24 highlight sits 2 pixels outside the 40 x 20 cell. Example: rpmbin 3 gives x
         ' = 208 against a cell left of 210.
-        sub20 = 82 + rpmbin * (42)
-        sub32 = 340 - loadbin * (22)
-        Panel3.SetBounds(sub20, sub32, Panel3.Width, Panel3.Height)
-        Panel4.SetBounds(sub20 - 80, 2, 44, 24)
-        Panel5.SetBounds(2, sub32 - 52, 32, 24)
+        linex = 82 + rpmbin * (42)
+        liney = 340 - loadbin * (22)
+        Panel3.SetBounds(linex, liney, Panel3.Width, Panel3.Height)
+        Panel4.SetBounds(linex - 80, 2, 44, 24)
+        Panel5.SetBounds(2, liney - 52, 32, 24)
         ' The last column has no next site to interpolate to, so the mark sits at its centre, 103
         ' + 17 * 42 = 817.
         If rpmbin = 17 Then
-            sub20 = 817
+            linex = 817
         Else
             ' RPM sites are stored divided by 50. Below the first site the mark is pinned to
             ' column 0's centre. Example: sites 40 and 50 (2000 and 2500 rpm), rpm 2250, rpmbin 2
             ' gives 103 + 84 + 42 * 0.5 = 208.
             If (rpm / 50) < page5(141) Then
-                sub20 = 103
+                linex = 103
             Else
-                sub20 = CInt(103 + 42 * rpmbin + 42 * ((rpm / 50 - page5(141 + rpmbin)) / (page5(142 + rpmbin) - page5(141 + rpmbin))))
+                linex = CInt(103 + 42 * rpmbin + 42 * ((rpm / 50 - page5(141 + rpmbin)) / (page5(142 + rpmbin) - page5(141 + rpmbin))))
             End If
         End If
-        lines(1).SetBounds(sub20, 337 - loadbin * (22), 3, 5)
-        lines(3).SetBounds(sub20, 362 - loadbin * (22), 3, 5)
-        lines(6).SetBounds(sub20 + 1, 335 - loadbin * (22), 1, 7)
-        lines(4).SetBounds(sub20 + 1, 362 - loadbin * (22), 1, 7)
+        lines(1).SetBounds(linex, 337 - loadbin * (22), 3, 5)
+        lines(3).SetBounds(linex, 362 - loadbin * (22), 3, 5)
+        lines(6).SetBounds(linex + 1, 335 - loadbin * (22), 1, 7)
+        lines(4).SetBounds(linex + 1, 362 - loadbin * (22), 1, 7)
         ' A non-zero page5(71) means the load axis is throttle position, compared raw. Otherwise
         ' page5(29) picks the MAP scaling, raw * k - c in kPa, and any value other than 0 or 1
         ' takes the 3 bar factors. Below the first load site the mark is pinned to row 0 (350);
         ' above the last, or on row 13, to row 13 (64 = 350 - 13 * 22).
         If page5(71) <> 0 Then
             If tps < (page5(2)) Then
-                sub32 = 350
+                liney = 350
             ElseIf tps > (page5(15)) Or loadbin = 13 Then
-                sub32 = 64
+                liney = 64
             Else
-                sub32 = CInt(350 - (22 * loadbin) - (22) * ((tps - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
+                liney = CInt(350 - (22 * loadbin) - (22) * ((tps - page5(2 + loadbin)) / (page5(3 + loadbin) - page5(2 + loadbin))))
             End If
         ElseIf page5(29) = 0 Then
             ' With the 1 bar factors a raw site of 200 is 0.41 * 200 - 1.0165 = 80.98 kPa.
             If map < ((0.41 * page5(2)) - 1.0165) Then
-                sub32 = 350
+                liney = 350
             ElseIf map > ((0.41 * page5(15)) - 1.0165) Or loadbin = 13 Then
-                sub32 = 64
+                liney = 64
             Else
-                sub32 = CInt(350 - (22 * loadbin) - (22) * ((map - ((0.41 * page5(2 + loadbin)) - 1.0165)) / ((0.41 * page5(3 + loadbin)) - 1.0165 - ((0.41 * page5(2 + loadbin)) - 1.0165))))
+                liney = CInt(350 - (22 * loadbin) - (22) * ((map - ((0.41 * page5(2 + loadbin)) - 1.0165)) / ((0.41 * page5(3 + loadbin)) - 1.0165 - ((0.41 * page5(2 + loadbin)) - 1.0165))))
             End If
         ElseIf page5(29) = 1 Then
             If map < ((0.8201 * page5(2)) - 2.033) Then
-                sub32 = 350
+                liney = 350
             ElseIf map > ((0.8201 * page5(15)) - 2.033) Or loadbin = 13 Then
-                sub32 = 64
+                liney = 64
             Else
-                sub32 = CInt(350 - (22 * loadbin) - (22) * ((map - ((0.8201 * page5(2 + loadbin)) - 2.033)) / ((0.8201 * page5(3 + loadbin)) - 2.033 - ((0.8201 * page5(2 + loadbin)) - 2.033))))
+                liney = CInt(350 - (22 * loadbin) - (22) * ((map - ((0.8201 * page5(2 + loadbin)) - 2.033)) / ((0.8201 * page5(3 + loadbin)) - 2.033 - ((0.8201 * page5(2 + loadbin)) - 2.033))))
             End If
         Else
             If map < ((1.2301 * page5(2)) - 3.0495) Then
-                sub32 = 350
+                liney = 350
             ElseIf map > ((1.2301 * page5(15)) - 3.0495) Or loadbin = 13 Then
-                sub32 = 64
+                liney = 64
             Else
-                sub32 = CInt(350 - (22 * loadbin) - (22) * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / ((1.2301 * page5(3 + loadbin)) - 3.0495 - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
+                liney = CInt(350 - (22 * loadbin) - (22) * ((map - ((1.2301 * page5(2 + loadbin)) - 3.0495)) / ((1.2301 * page5(3 + loadbin)) - 3.0495 - ((1.2301 * page5(2 + loadbin)) - 3.0495))))
             End If
         End If
-        lines(0).SetBounds(79 + rpmbin * (42), sub32, 5, 3)
-        lines(2).SetBounds(124 + rpmbin * (42), sub32, 5, 3)
-        lines(7).SetBounds(77 + rpmbin * (42), sub32 + 1, 7, 1)
-        lines(5).SetBounds(124 + rpmbin * (42), sub32 + 1, 7, 1)
+        lines(0).SetBounds(79 + rpmbin * (42), liney, 5, 3)
+        lines(2).SetBounds(124 + rpmbin * (42), liney, 5, 3)
+        lines(7).SetBounds(77 + rpmbin * (42), liney + 1, 7, 1)
+        lines(5).SetBounds(124 + rpmbin * (42), liney + 1, 7, 1)
         ' In a power run, visited cells stay dark and leave a trail until the box is cleared.
         ' Yellow cells are never repainted here, so a drag selection survives the 35 ms refresh.
         If powerenable = False Then 'if not in power run
@@ -778,48 +778,48 @@ Public Class pwmmap
         TextBox31.Text = page5(157) * 50
         TextBox32.Text = page5(158) * 50
         'def labels...
-        Dim control As Windows.Forms.Control
+        Dim ctrl As Windows.Forms.Control
         Dim ctr, result As Integer
         If page5(71) = 0 Then 'type is kpa
             If page5(29) = 0 Then 'if fixed 1bar map sensor
                 'load site 0
-                For Each control In Panel2.Controls
+                For Each ctrl In Panel2.Controls
                     For ctr = 1 To 14
-                        If TypeOf control Is TextBox And control.Name = "TextBox" & CStr(ctr) Then
+                        If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then
                             ' result is an Integer, so the kPa label is rounded to a whole number,
                             ' and anything below 0 shows 0. Example: raw 200 with 1 bar scaling is
                             ' 80.98, shown as 81.
                             result = (0.41 * page5(16 - ctr)) - 1.0165
-                            If result >= 0 Then control.Text = result Else control.Text = 0
+                            If result >= 0 Then ctrl.Text = result Else ctrl.Text = 0
                         End If
                     Next
                 Next
                 Label4.Text = "(kPa)"
             ElseIf page5(29) = 1 Then 'if fixed 2bar map sensor
-                For Each control In Panel2.Controls
+                For Each ctrl In Panel2.Controls
                     For ctr = 1 To 14
-                        If TypeOf control Is TextBox And control.Name = "TextBox" & CStr(ctr) Then
+                        If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then
                             result = (0.8201 * page5(16 - ctr)) - 2.033
-                            If result >= 0 Then control.Text = result Else control.Text = 0
+                            If result >= 0 Then ctrl.Text = result Else ctrl.Text = 0
                         End If
                     Next
                 Next
                 Label4.Text = "(kPa)"
             ElseIf page5(29) = 2 Then 'if fixed 3bar map sensor
-                For Each control In Panel2.Controls
+                For Each ctrl In Panel2.Controls
                     For ctr = 1 To 14
-                        If TypeOf control Is TextBox And control.Name = "TextBox" & CStr(ctr) Then
+                        If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then
                             result = (1.2301 * page5(16 - ctr)) - 3.0495
-                            If result >= 0 Then control.Text = result Else control.Text = 0
+                            If result >= 0 Then ctrl.Text = result Else ctrl.Text = 0
                         End If
                     Next
                 Next
                 Label4.Text = "(kPa)"
             End If
         Else
-            For Each control In Panel2.Controls
+            For Each ctrl In Panel2.Controls
                 For ctr = 1 To 14
-                    If TypeOf control Is TextBox And control.Name = "TextBox" & CStr(ctr) Then control.Text = page5(16 - ctr)
+                    If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then ctrl.Text = page5(16 - ctr)
                 Next
             Next
             Label4.Text = "(%)"
@@ -833,11 +833,11 @@ Public Class pwmmap
     ''' </summary>
     Public Sub CheckColours()
         Try
-            Dim easyctr As Integer
-            For easyctr = 0 To 251
-                If showingmapadjustform And Buttons(easyctr).BackColor.Equals(Color.Yellow) Then Continue For
-                Buttons(easyctr).BackColor = Color.FromArgb(240, 215, 150)
-                Buttons(easyctr).ForeColor = Color.Black
+            Dim x As Integer
+            For x = 0 To 251
+                If showingmapadjustform And Buttons(x).BackColor.Equals(Color.Yellow) Then Continue For
+                Buttons(x).BackColor = Color.FromArgb(240, 215, 150)
+                Buttons(x).ForeColor = Color.Black
             Next
             If showingmapadjustform And Buttons(keysitey * 18 + keysitex).BackColor.Equals(Color.Yellow) Then Exit Try
             Buttons(keysitey * 18 + keysitex).BackColor = Color.Blue

@@ -62,14 +62,14 @@ Public Class spark2form
             Buttons(c).Width = 40
             Buttons(c).Height = 20
 
-            Dim rem16, column As Integer
-            rem16 = c Mod 18
-            column = c \ 18
+            Dim column, row As Integer
+            column = c Mod 18
+            row = c \ 18
             ' The row is c \ 18 and the column is c Mod 18, so Top = 342 - row * 22 and Left = 84
             ' + col * 42. Example: cell 40 is row 2, column 4, at Top 298 and Left 252. The same
             ' row * 18 + col index addresses page6.
-            Buttons(c).Top = 302 - (column * 22) - (offset)
-            Buttons(c).Left = 84 + (rem16 * 42)
+            Buttons(c).Top = 302 - (row * 22) - (offset)
+            Buttons(c).Left = 84 + (column * 42)
             Buttons(c).Tag = c
             Buttons(c).Text = "0"
             Buttons(c).MaxLength = 3
@@ -233,18 +233,18 @@ Public Class spark2form
 
     Sub moveover(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If dragging = True Then
-            Dim a, inc_rowctr, dec_rowctr, rowsbelowstart, rowsabovestart As Integer
+            Dim x, inc_rowctr, dec_rowctr, rowsbelowstart, rowsabovestart As Integer
             ' The mouse is captured by the cell where the button went down, so e.X and e.Y stay
             ' relative to that start cell. rowctr and colctr hold how far dragsite has moved from
             ' it, 42 px per column and 22 px per row.
-            a = e.X
+            x = e.X
 
-            Dim b As Integer = e.Y
+            Dim y As Integer = e.Y
 
             ' This fires once the pointer passes the right edge of dragsite, a 40 px cell shifted
             ' by rowctr. Each move event steps at most one cell per axis, so a fast drag catches
             ' up over several events.
-            If a > 40 + rowctr And dragsite Mod 18 < 17 Then 'Moving to the right *************************************************
+            If x > 40 + rowctr And dragsite Mod 18 < 17 Then 'Moving to the right *************************************************
                 'Highlight in the rows below
                 rowsbelowstart = (dragsite \ 18) - (startdragsite \ 18)
                 ' When the count is negative the For loop runs no times, so only one of the two
@@ -279,7 +279,7 @@ Public Class spark2form
                         Me.Buttons(dragsite - 1 + (18 * inc_rowctr)).BackColor = Color.FromArgb(255, 150, 150)
                     Next
                 End If
-            ElseIf a < (-9 + rowctr) And dragsite Mod 18 > 0 Then 'Moving to the left**********************************************
+            ElseIf x < (-9 + rowctr) And dragsite Mod 18 > 0 Then 'Moving to the left**********************************************
                 'Highlight in the rows below
                 rowsbelowstart = (dragsite \ 18) - (startdragsite \ 18)
                 For dec_rowctr = 0 To rowsbelowstart
@@ -316,7 +316,7 @@ Public Class spark2form
 
             ' Row 0 is at the bottom, so moving up raises the row index by 18 cells and lowers
             ' colctr by 22.
-            If b < (-5 + colctr) And (dragsite \ 18) < 13 Then 'Moving up **********************************************************
+            If y < (-5 + colctr) And (dragsite \ 18) < 13 Then 'Moving up **********************************************************
                 'Highlight in the rows to the right
                 Dim rowsrightstart, rowsinc_rowctr As Integer
                 rowsrightstart = (dragsite Mod 18) - (startdragsite Mod 18)
@@ -348,7 +348,7 @@ Public Class spark2form
                         Buttons(dragsite - 18 + rowsdec_rowctr).BackColor = Color.FromArgb(255, 150, 150)
                     Next
                 End If
-            ElseIf b > (19 + colctr) And (dragsite \ 18) > 0 Then 'Moving down ****************************************************
+            ElseIf y > (19 + colctr) And (dragsite \ 18) > 0 Then 'Moving down ****************************************************
                 'Highlight in the rows to the right
                 Dim rowsrightstart, rowsinc_rowctr As Integer
                 rowsrightstart = (dragsite Mod 18) - (startdragsite Mod 18)
@@ -716,13 +716,13 @@ Public Class spark2form
             End Try
         ElseIf e.KeyCode = Keys.Right Then
             Try
-                Dim l As Integer
+                Dim lastcolumn As Integer
                 ' This matches the Panel6 cover; Left needs no such limit.
                 If partialaccess = True Then
-                    l = 2
-                Else : l = 17
+                    lastcolumn = 2
+                Else : lastcolumn = 17
                 End If
-                If keysitex < l Then
+                If keysitex < lastcolumn Then
                     ' Before leaving a cell, out-of-range text is reverted. Non-numeric text makes
                     ' CDbl throw, and the Catch reverts the same cell.
                     If (CDbl(Buttons(keysitey * 18 + keysitex).Text) > 49 Or _
