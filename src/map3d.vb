@@ -17,7 +17,7 @@ Public Class map3d
     ''' The largest value a cell of this map holds; the surface is scaled so that it stands 200 px
     ''' tall.
     ''' </summary>
-    Protected top As Integer = 255
+    Protected highest As Integer = 255
 
     Public Sub New()
         MyBase.New()
@@ -47,7 +47,7 @@ Public Class map3d
     ''' lifts the point.
     ''' </summary>
     Private Function corner(ByVal column As Integer, ByVal row As Integer, ByVal value As Integer) As Point
-        Return New Point(70 + column * 24 + row * 14, 400 - row * 12 - CInt(value * 200 / top))
+        Return New Point(70 + column * 24 + row * 14, 400 - row * 12 - CInt(value * 200 / highest))
     End Function
 
     ''' <summary>
@@ -119,7 +119,7 @@ Public Class spark13d
     Inherits map3d
     Public Sub New()
         Text = "Primary ignition map 3D"
-        top = 49
+        highest = 49
     End Sub
     Protected Overrides Function values() As Integer()
         Return page1
@@ -133,7 +133,7 @@ Public Class spark23d
     Inherits map3d
     Public Sub New()
         Text = "Secondary ignition map 3D"
-        top = 49
+        highest = 49
     End Sub
     Protected Overrides Function values() As Integer()
         Return page6
@@ -147,7 +147,7 @@ Public Class injtiming3d
     Inherits map3d
     Public Sub New()
         Text = "Injection timing map 3D"
-        top = 179
+        highest = 179
     End Sub
     Protected Overrides Function values() As Integer()
         Return page2
@@ -161,7 +161,7 @@ Public Class pwmmap3d
     Inherits map3d
     Public Sub New()
         Text = "PWM map 3D"
-        top = 200
+        highest = 200
     End Sub
     Protected Overrides Function values() As Integer()
         Return page4
