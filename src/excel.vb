@@ -328,17 +328,17 @@ Partial Public Class excel
                 If .ShowDialog = DialogResult.OK Then
                     FileName = .FileName
                     Try
-                        Using xlWriter As New StreamWriter(FileName)
+                        Using csvwriter As New StreamWriter(FileName)
                         ' The column order here must match the value order written for each sample
                         ' below.
-                        xlWriter.WriteLine("{0,0}", "Time, RPM, MAP, TPS, Voltage, Load site, Speed site, Advance, Pulsewidth 1 (ms), Pulsewidth 2 (ms), Duty 1, Duty 2, Injection angle, Coolant temp, Air temp, Coolant feedback, Air temp feedback, Dwell (ms), Injector opening time (ms), AFR1, AFR2, AFR target, AFR feedback, Idle duty, PWM duty")
+                        csvwriter.WriteLine("{0,0}", "Time, RPM, MAP, TPS, Voltage, Load site, Speed site, Advance, Pulsewidth 1 (ms), Pulsewidth 2 (ms), Duty 1, Duty 2, Injection angle, Coolant temp, Air temp, Coolant feedback, Air temp feedback, Dwell (ms), Injector opening time (ms), AFR1, AFR2, AFR target, AFR feedback, Idle duty, PWM duty")
                         Dim cc As Integer
                         For cc = 0 To arX.Count - 1
                             ' Stored fields are strings, so the arithmetic converts them to
                             ' numbers. For example, RPM 60 × 50 gives 3000, pulsewidth 100 × 0.064
                             ' gives 6.4 ms, dwell 80 × 0.05 gives 4 ms, and AFR 47 / 10 + 10 gives
                             ' 14.7.
-                            xlWriter.WriteLine("{0,0}", arX(cc).ToString & "," & (arR(cc) * 50).ToString & "," & arM(cc).ToString & "," & arT(cc).ToString & "," & (arV(cc) + 5).ToString & "," & arL(cc).ToString & "," & arS(cc).ToString & "," & arA(cc).ToString & "," & (arP1(cc) * 0.064).ToString & "," & (arP2(cc) * 0.064).ToString & "," & arD1(cc).ToString & "," & arD2(cc).ToString & "," & arI(cc).ToString & "," & arCt(cc).ToString & "," & arAt(cc).ToString & "," & arCFB(cc).ToString & "," & arAFB(cc).ToString & "," & (arDw(cc) * 0.05).ToString & "," & (arIO(cc) * 0.064).ToString & "," & ((arAF1(cc) / 10) + 10).ToString & "," & ((arAF2(cc) / 10) + 10).ToString & "," & ((arAFT(cc) / 10) + 10).ToString & "," & arAFFB(cc).ToString & "," & arID(cc).ToString & "," & arBD(cc).ToString)
+                            csvwriter.WriteLine("{0,0}", arX(cc).ToString & "," & (arR(cc) * 50).ToString & "," & arM(cc).ToString & "," & arT(cc).ToString & "," & (arV(cc) + 5).ToString & "," & arL(cc).ToString & "," & arS(cc).ToString & "," & arA(cc).ToString & "," & (arP1(cc) * 0.064).ToString & "," & (arP2(cc) * 0.064).ToString & "," & arD1(cc).ToString & "," & arD2(cc).ToString & "," & arI(cc).ToString & "," & arCt(cc).ToString & "," & arAt(cc).ToString & "," & arCFB(cc).ToString & "," & arAFB(cc).ToString & "," & (arDw(cc) * 0.05).ToString & "," & (arIO(cc) * 0.064).ToString & "," & ((arAF1(cc) / 10) + 10).ToString & "," & ((arAF2(cc) / 10) + 10).ToString & "," & ((arAFT(cc) / 10) + 10).ToString & "," & arAFFB(cc).ToString & "," & arID(cc).ToString & "," & arBD(cc).ToString)
                         Next
                         End Using
                     Catch exc As Exception
