@@ -78,4 +78,17 @@ Public Class DisplayTests
         numcyls = Space(10)
     End Sub
 
+    <Fact>
+    Public Sub StaticTimingReopensWithTheLockItSaved()
+        Dim window = Open(Of cranksensorsetup)(Program().MenuStaticTiming)
+        Run(Sub()
+                window.CheckBox2.Checked = True
+                window.Button1.PerformClick()
+                window.Close()
+            End Sub)
+        window = Open(Of cranksensorsetup)(Program().MenuStaticTiming)
+        Assert.True(window.CheckBox2.Checked)
+        Run(Sub() window.Close())
+    End Sub
+
 End Class

@@ -223,4 +223,21 @@ Public Class MapTests
         Assert.Equal("98", Box(Of TextBox)(window, "TextBox1").Text)
     End Sub
 
+    <Fact>
+    Public Sub PwmSubtractFloorsAtZero()
+        Dim window = OpenMap("pwm")
+        Enter(window, 0, "0.5")
+        Dim grid = Cells(window)
+        Run(Sub()
+                Drag(grid)
+                Dim dialog = Program().MdiChildren.OfType(Of mapadjust).Single()
+                dialog.RadioButton3.Checked = True
+                dialog.NumericUpDown1.Value = 1
+                dialog.Button1.PerformClick()
+                dialog.Close()
+            End Sub)
+        Assert.Equal("0", grid(0).Text)
+        Assert.Equal(0, page4(0))
+    End Sub
+
 End Class

@@ -97,4 +97,21 @@ Public Class SetupTests
         Run(Sub() window.Close())
     End Sub
 
+    <Fact>
+    Public Sub EachBrowseExportsOnlyItsOwnLog()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "tuner-export")
+        IO.Directory.CreateDirectory(folder)
+        Dim flags = {"1"}.Concat(Enumerable.Repeat("0", 23))
+        Dim first = IO.Path.Combine(folder, "first.log"), second = IO.Path.Combine(folder, "second.log"), csv = IO.Path.Combine(folder, "b.csv")
+        IO.File.WriteAllLines(first, {"Dralatec Log File - Injection"}.Concat(flags).Concat({"0 10", "1 11"}))
+        IO.File.WriteAllLines(second, {"Dralatec Log File - Injection"}.Concat(flags).Concat({"0 20"}))
+        IO.File.Delete(csv)
+        Dim window = Open(Of excel)(Program().MenuExcel)
+        Answering(Sub() window.Button1.PerformClick(), ChooseFile(first))
+        Answering(Sub() window.Button1.PerformClick(), ChooseFile(second))
+        Answering(Sub() window.Button2.PerformClick(), ChooseFile(csv))
+        Assert.Equal({"0", "1000"}, IO.File.ReadAllLines(csv).Skip(1).Single().Split(","c).Take(2).ToArray())
+        Run(Sub() window.Close())
+    End Sub
+
 End Class
