@@ -2,7 +2,7 @@ Public Class form4
     Inherits System.Windows.Forms.Form
 
 
-#Region " Windows Form Designer generated code "
+#Region " Events and fields "
 
     Public Event ClosedForm()
     Private WithEvents spark13dform As spark13d
