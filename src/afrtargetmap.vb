@@ -792,12 +792,12 @@ Public Class afrtargetmap
                 For Each c In Panel2.Controls
                     For x = 1 To 14
                         If TypeOf c Is TextBox And c.Name = "TextBox" & CStr(x) Then
-                            Dim a As Integer
+                            Dim kpa As Integer
                             ' TextBoxN shows page5(16 - N), so TextBox1 at the top holds page5(15)
                             ' and TextBox14 at the bottom holds page5(2). Negative kPa is shown as
                             ' 0.
-                            a = 0.41 * page5(16 - x) - 1.0165
-                            If a >= 0 Then c.Text = a Else c.Text = 0
+                            kpa = 0.41 * page5(16 - x) - 1.0165
+                            If kpa >= 0 Then c.Text = kpa Else c.Text = 0
                         End If
                     Next x
                 Next c
@@ -809,9 +809,9 @@ Public Class afrtargetmap
                 For Each c In Panel2.Controls
                     For x = 1 To 14
                         If TypeOf c Is TextBox And c.Name = "TextBox" & CStr(x) Then
-                            Dim a As Integer
-                            a = 0.8201 * page5(16 - x) - 2.033
-                            If a >= 0 Then c.Text = a Else c.Text = 0
+                            Dim kpa As Integer
+                            kpa = 0.8201 * page5(16 - x) - 2.033
+                            If kpa >= 0 Then c.Text = kpa Else c.Text = 0
                         End If
                     Next x
                 Next c
@@ -823,9 +823,9 @@ Public Class afrtargetmap
                 For Each c In Panel2.Controls
                     For x = 1 To 14
                         If TypeOf c Is TextBox And c.Name = "TextBox" & CStr(x) Then
-                            Dim a As Integer
-                            a = 1.2301 * page5(16 - x) - 3.0495
-                            If a >= 0 Then c.Text = a Else c.Text = 0
+                            Dim kpa As Integer
+                            kpa = 1.2301 * page5(16 - x) - 3.0495
+                            If kpa >= 0 Then c.Text = kpa Else c.Text = 0
                         End If
                     Next x
                 Next c

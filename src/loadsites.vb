@@ -21,9 +21,9 @@ Public Class loadsites
     ''' </summary>
     Public Sub copyaxissitesin()
 
-        Dim con1 As Control
+        Dim ctrl As Control
         Dim id As Integer
-        Dim temp As Integer
+        Dim kpa As Integer
 
         ' page5(71) = 0 selects a pressure load axis in kPa, and any other value selects throttle
         ' percent. page5(29) then picks the 1, 2 or 3 bar scale; a value other than 0, 1 or 2
@@ -36,18 +36,18 @@ Public Class loadsites
                 ' The inner loop pairs each box with its index by name, so TextBoxN always shows
                 ' page5(N + 1): TextBox1 is page5(2) and TextBox14 is page5(15). The order of the
                 ' boxes in Panel2 does not matter.
-                For Each con1 In Panel2.Controls
+                For Each ctrl In Panel2.Controls
                     id = 1
                     Do While id < 15
-                        If TypeOf con1 Is TextBox And con1.Name = "TextBox" + CStr(id) Then
-                            ' temp is an Integer, so the kPa value is rounded on assignment. For
+                        If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" + CStr(id) Then
+                            ' kpa is an Integer, so the kPa value is rounded on assignment. For
                             ' example, raw 100 gives 41.0 - 1.0165 = 39.98, shown as 40. Raw 0 or
                             ' 1 gives a small negative, which is clamped to 0 below.
-                            temp = (0.4100 * page5(1 + id)) - 1.0165
-                            If temp >= 0 Then
-                                con1.Text = CStr(temp)
+                            kpa = (0.4100 * page5(1 + id)) - 1.0165
+                            If kpa >= 0 Then
+                                ctrl.Text = CStr(kpa)
                             Else
-                                con1.Text = "0"
+                                ctrl.Text = "0"
                             End If
                         End If
                         id = id + 1
@@ -55,17 +55,17 @@ Public Class loadsites
                 Next
 
             ElseIf page5(29) = 1 Then
-                For Each con1 In Panel2.Controls
+                For Each ctrl In Panel2.Controls
                     id = 1
                     Do While id < 15
-                        If TypeOf con1 Is TextBox And con1.Name = "TextBox" + CStr(id) Then
+                        If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" + CStr(id) Then
                             ' This is the 2 bar scale, rounded to an Integer as in the 1 bar case.
                             ' Raw 100 gives 82.01 - 2.033 = 79.98, shown as 80.
-                            temp = (0.8201 * page5(1 + id)) - 2.033
-                            If temp >= 0 Then
-                                con1.Text = CStr(temp)
+                            kpa = (0.8201 * page5(1 + id)) - 2.033
+                            If kpa >= 0 Then
+                                ctrl.Text = CStr(kpa)
                             Else
-                                con1.Text = "0"
+                                ctrl.Text = "0"
                             End If
                         End If
                         id = id + 1
@@ -73,17 +73,17 @@ Public Class loadsites
                 Next
 
             ElseIf page5(29) = 2 Then
-                For Each con1 In Panel2.Controls
+                For Each ctrl In Panel2.Controls
                     id = 1
                     Do While id < 15
-                        If TypeOf con1 Is TextBox And con1.Name = "TextBox" + CStr(id) Then
+                        If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" + CStr(id) Then
                             ' This is the 3 bar scale. Raw 100 gives 123.01 - 3.0495 = 119.96,
                             ' shown as 120.
-                            temp = (1.2301 * page5(1 + id)) - 3.0495
-                            If temp >= 0 Then
-                                con1.Text = CStr(temp)
+                            kpa = (1.2301 * page5(1 + id)) - 3.0495
+                            If kpa >= 0 Then
+                                ctrl.Text = CStr(kpa)
                             Else
-                                con1.Text = "0"
+                                ctrl.Text = "0"
                             End If
                         End If
                         id = id + 1
@@ -92,13 +92,13 @@ Public Class loadsites
 
             End If
         Else
-            For Each con1 In Panel2.Controls
+            For Each ctrl In Panel2.Controls
                 id = 1
                 Do While id < 15
-                    If TypeOf con1 Is TextBox And con1.Name = "TextBox" + CStr(id) Then
+                    If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" + CStr(id) Then
                         ' In throttle mode the raw value is shown as is, with no scaling and no
                         ' clamp at zero.
-                        con1.Text = CStr(page5(1 + id))
+                        ctrl.Text = CStr(page5(1 + id))
                     End If
                     id = id + 1
                 Loop

@@ -779,18 +779,18 @@ Public Class pwmmap
         TextBox32.Text = page5(158) * 50
         'def labels...
         Dim ctrl As Windows.Forms.Control
-        Dim ctr, result As Integer
+        Dim ctr, kpa As Integer
         If page5(71) = 0 Then 'type is kpa
             If page5(29) = 0 Then 'if fixed 1bar map sensor
                 'load site 0
                 For Each ctrl In Panel2.Controls
                     For ctr = 1 To 14
                         If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then
-                            ' result is an Integer, so the kPa label is rounded to a whole number,
+                            ' kpa is an Integer, so the kPa label is rounded to a whole number,
                             ' and anything below 0 shows 0. Example: raw 200 with 1 bar scaling is
                             ' 80.98, shown as 81.
-                            result = (0.41 * page5(16 - ctr)) - 1.0165
-                            If result >= 0 Then ctrl.Text = result Else ctrl.Text = 0
+                            kpa = (0.41 * page5(16 - ctr)) - 1.0165
+                            If kpa >= 0 Then ctrl.Text = kpa Else ctrl.Text = 0
                         End If
                     Next
                 Next
@@ -799,8 +799,8 @@ Public Class pwmmap
                 For Each ctrl In Panel2.Controls
                     For ctr = 1 To 14
                         If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then
-                            result = (0.8201 * page5(16 - ctr)) - 2.033
-                            If result >= 0 Then ctrl.Text = result Else ctrl.Text = 0
+                            kpa = (0.8201 * page5(16 - ctr)) - 2.033
+                            If kpa >= 0 Then ctrl.Text = kpa Else ctrl.Text = 0
                         End If
                     Next
                 Next
@@ -809,8 +809,8 @@ Public Class pwmmap
                 For Each ctrl In Panel2.Controls
                     For ctr = 1 To 14
                         If TypeOf ctrl Is TextBox And ctrl.Name = "TextBox" & CStr(ctr) Then
-                            result = (1.2301 * page5(16 - ctr)) - 3.0495
-                            If result >= 0 Then ctrl.Text = result Else ctrl.Text = 0
+                            kpa = (1.2301 * page5(16 - ctr)) - 3.0495
+                            If kpa >= 0 Then ctrl.Text = kpa Else ctrl.Text = 0
                         End If
                     Next
                 Next

@@ -875,7 +875,7 @@ Public Class spark2form
         TextBox31.Text = CStr(page5(157) * 50)
         TextBox32.Text = CStr(page5(158) * 50)
         Dim ctrl As System.Windows.Forms.Control
-        Dim i, v As Integer
+        Dim i, kpa As Integer
 
         If page5(71) = 0 Then
             If page5(29) = 0 Then
@@ -886,9 +886,9 @@ Public Class spark2form
                         If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & CStr(i) Then
                             ' Example: a raw bin of 100 gives 41 - 1.0165 = 39.98, shown as 40. A
                             ' raw 1 gives -0.6 and is shown as 0.
-                            v = CInt(0.41 * page5(16 - i) - 1.0165)
-                            If v >= 0 Then
-                                ctrl.Text = CStr(v)
+                            kpa = CInt(0.41 * page5(16 - i) - 1.0165)
+                            If kpa >= 0 Then
+                                ctrl.Text = CStr(kpa)
                             Else
                                 ctrl.Text = "0"
                             End If
@@ -900,9 +900,9 @@ Public Class spark2form
                 For Each ctrl In Panel2.Controls
                     For i = 1 To 14
                         If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & CStr(i) Then
-                            v = CInt(0.8201 * page5(16 - i) - 2.033)
-                            If v >= 0 Then
-                                ctrl.Text = CStr(v)
+                            kpa = CInt(0.8201 * page5(16 - i) - 2.033)
+                            If kpa >= 0 Then
+                                ctrl.Text = CStr(kpa)
                             Else
                                 ctrl.Text = "0"
                             End If
@@ -914,9 +914,9 @@ Public Class spark2form
                 For Each ctrl In Panel2.Controls
                     For i = 1 To 14
                         If TypeOf (ctrl) Is TextBox And ctrl.Name = "TextBox" & CStr(i) Then
-                            v = CInt(1.2301 * page5(16 - i) - 3.0495)
-                            If v >= 0 Then
-                                ctrl.Text = CStr(v)
+                            kpa = CInt(1.2301 * page5(16 - i) - 3.0495)
+                            If kpa >= 0 Then
+                                ctrl.Text = CStr(kpa)
                             Else
                                 ctrl.Text = "0"
                             End If
